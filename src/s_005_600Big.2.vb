@@ -321,7 +321,7 @@ Partial Public Class s_005_600Big
         Dim src_my_named(MJ_Pram.ShopInfo.ShopPrintSize.Length - 1) As String
         Dim MessString As String
 
-        For spc = 0 To MJ_Pram.ShopInfo.ShopPrintSize.Length - 1 Step 1
+        For spc As Integer = 0 To MJ_Pram.ShopInfo.ShopPrintSize.Length - 1 Step 1
             ' Names are converted to full-width before padding to 12 characters. The count is
             ' right-aligned in 4, e.g. "   3 枚".
             MessString = StrConv(MJ_Pram.ShopInfo.ShopPrintSize(spc).PrintName, vbWide)

@@ -601,7 +601,7 @@ Partial Public Class s_005_600Big
                     ' Line types 0 and 4 stamp a filled circle the width of the pen at the start
                     ' of each segment, which rounds the joints. The final point gets no circle.
                     If RakugakiLine(i).InputLine = 0 OrElse RakugakiLine(i).InputLine = 4 Then
-                        g.FillEllipse(myBrush, p1.X - (RakugakiLine(i).Lin_Bold / 2 * Ritsu), p1.Y - (RakugakiLine(i).Lin_Bold / 2 * Ritsu), RakugakiLine(i).Lin_Bold * Ritsu, RakugakiLine(i).Lin_Bold * Ritsu)
+                        g.FillEllipse(myBrush, CSng(p1.X - (RakugakiLine(i).Lin_Bold / 2 * Ritsu)), CSng(p1.Y - (RakugakiLine(i).Lin_Bold / 2 * Ritsu)), CSng(RakugakiLine(i).Lin_Bold * Ritsu), CSng(RakugakiLine(i).Lin_Bold * Ritsu))
                     End If
                     ' The dash style stays on the pen for the rest of the stroke. Type 3 is
                     ' dotted, 1 is dash-dot with round caps, and 5 is dash-dot with triangle caps.

@@ -1,6 +1,5 @@
 Imports System.Drawing.Printing
 Imports System.Drawing.Drawing2D
-Imports System.Windows.Forms.ComboBox
 
 Public Class s_0061_ReCheck
 

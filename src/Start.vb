@@ -1,0 +1,4 @@
+Public Class Start
+
+
+End Class

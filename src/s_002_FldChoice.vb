@@ -1,0 +1,4 @@
+Public Class s_002_FldChoice
+
+
+End Class

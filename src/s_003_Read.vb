@@ -1,0 +1,4 @@
+Public Class s_003_Read
+
+
+End Class

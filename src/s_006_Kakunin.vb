@@ -1,0 +1,4 @@
+Public Class s_006_Kakunin
+
+
+End Class

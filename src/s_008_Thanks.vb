@@ -1,0 +1,4 @@
+Public Class s_008_Thanks
+
+
+End Class
