@@ -581,7 +581,7 @@ Public Class s_007_UpLoad
 
             ' RenameDirectory takes only the new name. The ".ft" name is saved in okuridata so a
             ' later retry can find the folder.
-            My.Computer.FileSystem.RenameDirectory("c:\order\" & FldName, FldName & ".ft")
+            My.Computer.FileSystem.RenameDirectory(FldRoot & "Order/" & FldName, FldName & ".ft")
             My.Settings.okuridata = FldName & ".ft"
             System.Windows.Forms.Application.DoEvents()
             My.Settings.okurizumi = 0
