@@ -12,7 +12,8 @@ console=$(ls -d ~/.nuget/packages/nunit.consolerunner/*/tools | tail -1)
 cd tests/bin/Debug/net48
 export MONO_IOMAP=all
 rc=0
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$console/nunit3-console.exe" NetPrintDX.Tests.dll --noresult --workers=0 "$@" | tee /tmp/netprintdx-tests.log || rc=$?
+log=$(mktemp)
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$console/nunit3-console.exe" NetPrintDX.Tests.dll --noresult --workers=0 "$@" | tee "$log" || rc=$?
 # The closing line in the plain form: "N passed, N failed".
-sed -n 's/^ *Test Count: [0-9]*, Passed: \([0-9]*\), Failed: \([0-9]*\).*/\1 passed, \2 failed/p' /tmp/netprintdx-tests.log
+sed -n 's/^ *Test Count: [0-9]*, Passed: \([0-9]*\), Failed: \([0-9]*\).*/\1 passed, \2 failed/p' "$log"
 exit $rc
