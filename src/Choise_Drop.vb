@@ -87,10 +87,10 @@ Public Class Choise_Drop
             If My.Computer.FileSystem.DirectoryExists(FileName) Then
                 ' Only the folder's top level is searched; a folder listed twice adds its files
                 ' twice.
-                For Each f As String In My.Computer.FileSystem.GetFiles(FileName, FileIO.SearchOption.SearchTopLevelOnly, "*.jpg")
+                For Each f As String In My.Computer.FileSystem.GetFiles(FileName, FileIO.SearchOption.SearchTopLevelOnly, "*.jpg", "*.JPG")
                     Dragfilelist.Add(f)
                 Next
-                For Each f As String In My.Computer.FileSystem.GetFiles(FileName, FileIO.SearchOption.SearchTopLevelOnly, "*.jpeg")
+                For Each f As String In My.Computer.FileSystem.GetFiles(FileName, FileIO.SearchOption.SearchTopLevelOnly, "*.jpeg", "*.JPEG")
                     Dragfilelist.Add(f)
                 Next
             Else
