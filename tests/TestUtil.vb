@@ -68,13 +68,17 @@ Module TestUtil
         Using bmp As New Bitmap(w, h), g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.SteelBlue)
             g.FillEllipse(Brushes.Orange, w \ 4, h \ 4, w \ 2, h \ 2)
-            Dim item As Imaging.PropertyItem = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(Imaging.PropertyItem)), Imaging.PropertyItem)
-            item.Id = &H9004
-            item.Type = 2
-            item.Value = Text.Encoding.ASCII.GetBytes(exifDate & ChrW(0))
-            item.Len = item.Value.Length
-            bmp.SetPropertyItem(item)
-            bmp.Save(path, Imaging.ImageFormat.Jpeg)
+            ' libgdiplus neither sets nor writes property items, so the Exif segment (IFD0 pointing
+            ' to an Exif IFD holding the date) goes in by hand, right after the JPEG's SOI. Mono's
+            ' Image.FromStream gives no Exif for a file of 64 KB or less (a camera's are larger), so
+            ' 64 KB of zeros follow the image's end.
+            Dim jpeg As New MemoryStream
+            bmp.Save(jpeg, Imaging.ImageFormat.Jpeg)
+            Dim d() As Byte = Text.Encoding.ASCII.GetBytes(exifDate & ChrW(0))
+            Dim tiff() As Byte = {73, 73, 42, 0, 8, 0, 0, 0, 1, 0, &H69, &H87, 4, 0, 1, 0, 0, 0, 26, 0, 0, 0, 0, 0, 0, 0,
+                                  1, 0, 4, &H90, 2, 0, CByte(d.Length), 0, 0, 0, 44, 0, 0, 0, 0, 0, 0, 0}
+            Dim app1() As Byte = {&HFF, &HE1, 0, CByte(8 + tiff.Length + d.Length), 69, 120, 105, 102, 0, 0}
+            File.WriteAllBytes(path, jpeg.ToArray.Take(2).Concat(app1).Concat(tiff).Concat(d).Concat(jpeg.ToArray.Skip(2)).Concat(New Byte(65535) {}).ToArray)
         End Using
         Return path
     End Function

@@ -3,7 +3,7 @@
 # and runs every test under Mono on a virtual display. Run from the project's root.
 set -euo pipefail
 cd "$(dirname "$0")/.."
-need=(mono-complete xvfb xauth fonts-ipafont-gothic python3-pyftpdlib gcc)
+need=(mono-complete xvfb xauth fonts-ipafont-gothic python3-pyftpdlib gcc dosfstools fusefat)
 if ! dpkg -s "${need[@]}" >/dev/null 2>&1; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
 fi
