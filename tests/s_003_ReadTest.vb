@@ -29,7 +29,7 @@ Public Class s_003_ReadTest
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             f.Close()
         Next
-        Sh("umount " & Card & " || fusermount -u " & Card & "; rmdir " & Card & "; true")
+        Sh("(umount " & Card & " || fusermount -u " & Card & ") 2>/dev/null; rmdir " & Card & " 2>/dev/null; true")
         If Directory.Exists(Dir) Then Directory.Delete(Dir, True)
         MJ_Pram.SelImg = SavedSelImg
         MJ_Pram.ShopInfo = SavedShop
@@ -92,7 +92,7 @@ Public Class s_003_ReadTest
         Dim img As String = Path.Combine(Dir, "card.img")
         Directory.CreateDirectory(Dir)
         ' The kernel may lack vfat; FUSE mounts the same image then.
-        Sh("truncate -s 8M " & img & " && mkfs.vfat " & img & " >/dev/null && mkdir -p " & Card & " && (mount -o loop " & img & " " & Card & " 2>/dev/null || fusefat -o rw+ " & img & " " & Card & ")")
+        Sh("truncate -s 8M " & img & " && mkfs.vfat " & img & " >/dev/null && mkdir -p " & Card & " && (mount -o loop " & img & " " & Card & " 2>/dev/null || fusefat -o rw+ " & img & " " & Card & " >/dev/null 2>&1)")
         MakePhoto(Card & "/DCIM/100TEST/IMG_0001.JPG", 320, 240, "2022:03:04 05:06:07")
         MakePhoto(Card & "/DCIM/101TEST/IMG_0001.JPG", 240, 320)
         MakePhoto(Card & "/DCIM/101TEST/IMG_0002.jpeg", 100, 100)
