@@ -63,7 +63,7 @@ Partial Public Class s_005_600Big
     Dim ColorKako() As Stc_ColorKako
     Dim KakoImg() As Bitmap
     Dim rakugakiMouse As Boolean
-    Dim RBtn() As RadioButton
+    Dim RBtn(3) As RadioButton
 
     Dim Moji As String
     Dim MojiSize As Single
