@@ -170,6 +170,52 @@ Partial Public Class s_005_600Big
         PictureBox2.Refresh()
     End Sub
 
+    Private Sub PictureBox1_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseDown
+        If Rakugaki <> True Then Exit Sub 'ユーザーがキャプチャモードでない場合は処理を抜ける
+        rakugakiMouse = True 'マウスが押されているフラグを設定
+
+        ' The overlay has PictureBox1's size, as Button37_Click makes it, so points are kept in
+        ' box pixels and RakugakiIn scales them by Ritsu.
+        If RakugakiImg Is Nothing Then
+            RakugakiImg = New Bitmap(PictureBox1.Width, PictureBox1.Height)
+        End If
+        If Pointlist Is Nothing Then
+            Pointlist = New ArrayList
+        End If
+        Pointlist.Clear()
+
+        ' Every stroke starts with ptStart. A straight stroke gets ptEnd added by MouseUp.
+        ptStart = e.Location
+        ptEnd = e.Location
+        Pointlist.Add(ptStart)
+    End Sub
+
+    Private Sub PictureBox1_MouseMove(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseMove
+        If Rakugaki <> True Then Exit Sub 'ユーザーがキャプチャモードでない場合は処理を抜ける
+        If rakugakiMouse <> True Then Exit Sub 'マウスが押されていない場合は処理を抜ける
+
+        Dim ptLast As PointF = ptEnd
+        ptEnd = e.Location
+
+        ' Styles 0 and 4 are freehand: each move is drawn at once, in the way Button37_Click
+        ' redraws a stroke, and its point is kept. Straight styles only follow ptEnd.
+        If InputLine = 0 OrElse InputLine = 4 Then
+            Dim R_g As Graphics
+            R_g = Graphics.FromImage(RakugakiImg)
+            If RakugakiColor <> Color.Silver Then R_g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
+            If RakugakiColor = Color.Silver Then R_g.SmoothingMode = Drawing2D.SmoothingMode.None
+            Dim pen As New Pen(RakugakiColor, PenBold)
+            Dim Line_brush As New SolidBrush(RakugakiColor)
+            R_g.FillEllipse(Line_brush, CSng(ptLast.X - PenBold / 2), CSng(ptLast.Y - PenBold / 2), CSng(PenBold), CSng(PenBold))
+            R_g.DrawLine(pen, ptLast, ptEnd)
+            R_g.Dispose()
+            pen.Dispose()
+            Line_brush.Dispose()
+            Pointlist.Add(ptEnd)
+            PictureBox1.Refresh()
+        End If
+    End Sub
+
     Private Sub PictureBox1_MouseUp(sender As Object, e As MouseEventArgs) Handles PictureBox1.MouseUp
         If Rakugaki <> True Then Exit Sub 'ユーザーがキャプチャモードでない場合は処理を抜ける
         rakugakiMouse = False 'マウスが押されていないフラグを設定
@@ -221,7 +267,7 @@ Partial Public Class s_005_600Big
         RakugakiLine(LinesLength).Lin_Color = RakugakiColor
 
         RakugakiLine(LinesLength).InputLine = InputLine
-
+        PictureBox1.Refresh() 'まっすぐな線は離した時に描くので再表示
 
     End Sub
     Private Sub PictureBox2_Paint(sender As Object, e As PaintEventArgs) Handles PictureBox2.Paint
