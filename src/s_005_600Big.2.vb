@@ -41,7 +41,9 @@ Partial Public Class s_005_600Big
                         ' Yes confirms and closes the form, so the TabCon update below is skipped.
                         If result = DialogResult.Yes Then
 
-                            Call TrimIMG()
+                            ' Mono's TabControl reads the selected page after this event, so a confirm that closes
+                            ' the form runs after it.
+                            BeginInvoke(New MethodInvoker(AddressOf TrimIMG))
                             Exit Sub
                         ElseIf result = DialogResult.No Then
                             ' No discards the trim, and TabCon moves to the new tab before the
@@ -77,9 +79,11 @@ Partial Public Class s_005_600Big
                            MessageBoxButtons.YesNoCancel,
                            MessageBoxIcon.Exclamation)
                         If result = DialogResult.Yes Then
-                            Call ColorChenge_Kakutei()
-                            Close()
-                            Finalize()
+                            BeginInvoke(New MethodInvoker(Sub()
+                                                              Call ColorChenge_Kakutei()
+                                                              Close()
+                                                              Finalize()
+                                                          End Sub))
                             Exit Sub
                         ElseIf result = DialogResult.No Then
                             Me.SuspendLayout()
@@ -124,9 +128,11 @@ Partial Public Class s_005_600Big
                             PictureBox1.Refresh()
                         End If
                         If result = DialogResult.Yes Then
-                            MojiIN()
-                            Close()
-                            Finalize()
+                            BeginInvoke(New MethodInvoker(Sub()
+                                                              MojiIN()
+                                                              Close()
+                                                              Finalize()
+                                                          End Sub))
                             Exit Sub
                         End If
                         If result = DialogResult.Cancel Then
@@ -172,9 +178,11 @@ Partial Public Class s_005_600Big
                         End If
                         If result = DialogResult.Yes Then
                             '描画確定
-                            RakugakiIn()
-                            Close()
-                            Finalize()
+                            BeginInvoke(New MethodInvoker(Sub()
+                                                              RakugakiIn()
+                                                              Close()
+                                                              Finalize()
+                                                          End Sub))
                             Exit Sub
                         End If
                         If result = DialogResult.Cancel Then
