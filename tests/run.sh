@@ -7,6 +7,7 @@ need=(mono-complete xvfb xauth fonts-ipafont-gothic python3-pyftpdlib gcc)
 if ! dpkg -s "${need[@]}" >/dev/null 2>&1; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
 fi
+dotnet build stubs/OrderServer/OrderServer.vbproj -nologo -v q
 dotnet build tests/NetPrintDX.Tests.vbproj -nologo -v q
 console=$(ls -d ~/.nuget/packages/nunit.consolerunner/*/tools | tail -1)
 cd tests/bin/Debug/net48
