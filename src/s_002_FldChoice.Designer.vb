@@ -34,7 +34,7 @@ Partial Class s_002_FldChoice
         Me.Label1.ForeColor = System.Drawing.Color.Red
         Me.Label1.Location = New System.Drawing.Point(12, 9)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(386, 23)
+        Me.Label1.Size = New System.Drawing.Size(416, 23)
         Me.Label1.TabIndex = 0
         Me.Label1.Text = "注文する写真の選び方を選んで下さい"
         Me.Label1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -45,7 +45,7 @@ Partial Class s_002_FldChoice
         Me.Button1.Font = New System.Drawing.Font("MS UI Gothic", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.Button1.Location = New System.Drawing.Point(12, 42)
         Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(190, 60)
+        Me.Button1.Size = New System.Drawing.Size(205, 60)
         Me.Button1.TabIndex = 1
         Me.Button1.Text = "ファイル・フォルダから選ぶ"
         Me.Button1.UseVisualStyleBackColor = False
@@ -54,17 +54,17 @@ Partial Class s_002_FldChoice
         '
         Me.Button2.BackColor = System.Drawing.Color.Yellow
         Me.Button2.Font = New System.Drawing.Font("MS UI Gothic", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-        Me.Button2.Location = New System.Drawing.Point(208, 42)
+        Me.Button2.Location = New System.Drawing.Point(223, 42)
         Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(190, 60)
+        Me.Button2.Size = New System.Drawing.Size(205, 60)
         Me.Button2.TabIndex = 2
-        Me.Button2.Text = "カード・USBメモリ・CDから選ぶ"
+        Me.Button2.Text = "カード・USBメモリ・CD" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "から選ぶ"
         Me.Button2.UseVisualStyleBackColor = False
         '
         'Button3
         '
         Me.Button3.BackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
-        Me.Button3.Location = New System.Drawing.Point(175, 112)
+        Me.Button3.Location = New System.Drawing.Point(190, 112)
         Me.Button3.Name = "Button3"
         Me.Button3.Size = New System.Drawing.Size(60, 35)
         Me.Button3.TabIndex = 3
@@ -76,7 +76,7 @@ Partial Class s_002_FldChoice
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.White
-        Me.ClientSize = New System.Drawing.Size(410, 158)
+        Me.ClientSize = New System.Drawing.Size(440, 158)
         Me.ControlBox = False
         Me.Controls.Add(Me.Button3)
         Me.Controls.Add(Me.Button2)

@@ -9,7 +9,8 @@ Imports System.Net.Sockets
 ''' API, for a test that sends an order:
 '''   Servers.Start()              starts whichever stand-in is not running (idempotent) and points
 '''                                the program at them (http_proxy, no_proxy for localhost). Call it
-'''                                first in each test or SetUp that needs them.
+'''                                first in each test or SetUp that needs them, before the run's
+'''                                first web request (Mono reads the proxy setting once).
 '''   Servers.FtpFolder(1)         folder of the first account  (settings ftp:    port 2121, netprint)
 '''   Servers.FtpFolder(2)         folder of the second account (settings secftp: port 2122, netprint2)
 '''   Servers.Registrations()      the mode=gazoupin registrations recorded so far, oldest first, each
