@@ -26,9 +26,7 @@ Public Class StartTest
 
     <TearDown>
     Public Sub TearDown()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            f.Close()
-        Next
+        CloseForms()
         Pump()
         ' A form shown with ShowDialog is hidden, not disposed, by Close; the next start needs a new one.
         NetPrintDX.My.MyProject.Forms.s_031_backLoad = Nothing

@@ -40,6 +40,13 @@ Module TestUtil
         Next
     End Sub
 
+    ''' <summary>Closes every open form, as a test leaves the program.</summary>
+    Public Sub CloseForms()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            f.Close()
+        Next
+    End Sub
+
     ''' <summary>Raises the control's Click as a mouse click does.</summary>
     Public Sub Click(ByVal c As Control)
         GetType(Control).GetMethod("OnClick", Hidden).Invoke(c, {EventArgs.Empty})

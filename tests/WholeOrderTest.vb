@@ -25,9 +25,7 @@ Public Class WholeOrderTest
 
     <TearDown>
     Public Sub TearDown()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            f.Close()
-        Next
+        CloseForms()
         Pump()
         MJ_Pram.SelImg = Nothing
         MJ_Pram.FldRoot = savedRoot

@@ -26,9 +26,7 @@ Public Class s_003_ReadTest
 
     <TearDown>
     Public Sub TearDown()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            f.Close()
-        Next
+        CloseForms()
         Sh("(umount " & Card & " || fusermount -u " & Card & ") 2>/dev/null; rmdir " & Card & " 2>/dev/null; true")
         If Directory.Exists(Dir) Then Directory.Delete(Dir, True)
         MJ_Pram.SelImg = SavedSelImg
