@@ -9,7 +9,7 @@ if ! dpkg -s "${need[@]}" >/dev/null 2>&1; then
 fi
 dotnet build stubs/OrderServer/OrderServer.vbproj -nologo -v q
 dotnet build tests/NetPrintDX.Tests.vbproj -nologo -v q
-console=$(ls -d ~/.nuget/packages/nunit.consolerunner/*/tools | tail -1)
+console=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/nunit.consolerunner/*/tools | tail -1)
 cd tests/bin/Debug/net48
 export MONO_IOMAP=all
 rc=0
