@@ -12,6 +12,9 @@ Public Class s_005_600BigTest
     Private SavedBicPath, SavedInput, SavedPage As Integer
     Private SavedBig() As Image
     Private Editor As NetPrintDX.s_005_600Big
+    Private Order As NetPrintDX.s_004_Order600
+    ''' <summary>The photo opened: the second on the order screen's first page.</summary>
+    Private Const Photo As Integer = 1
 
     <SetUp>
     Public Sub OpenEditor()
@@ -19,34 +22,26 @@ Public Class s_005_600BigTest
         SavedBicPath = MJ_Pram.IntBicPath : SavedInput = MJ_Pram.InputSize : SavedPage = MJ_Pram.Page
         SavedBig = MJ_Pram.BigImg
         WatchMessages()
-        ' MakePhoto's SetPropertyItem fails on a new bitmap under libgdiplus, so the photo is drawn
-        ' the same way here without Exif, and the date is given by hand.
-        Dim photo As String = Path.Combine(Dir, "P1.jpg")
-        Directory.CreateDirectory(Dir)
-        Using bmp As New Bitmap(600, 400), g As Graphics = Graphics.FromImage(bmp)
-            g.Clear(Color.SteelBlue)
-            g.FillEllipse(Brushes.Orange, 150, 100, 300, 200)
-            bmp.Save(photo, Imaging.ImageFormat.Jpeg)
-        End Using
-        MJ_Pram.ShopInfo.ShopPrintSize = {Size("L", 127, 89, 3), Size("2L", 178, 127, 0)}
-        MJ_ExifReader.PropertyExifFileName = photo
-        Dim sel As New MJ_Pram.STC_SelImg
-        sel.Kihon.ObjFilePath = photo
-        sel.Kihon.ObjOnly_Filename = "P1.jpg"
-        sel.Kihon.ObjRead_No = "001"
-        sel.Kihon.ObjThumb = MJ_ExifReader.ExifRead.ObjExif.ExifThumb
-        sel.Kihon.ObjExif.ExifDate = "2024/05/06"
-        sel.Kihon.ObjExif.ObjWidth = MJ_ExifReader.ExifRead.ObjWidth
-        sel.Kihon.ObjExif.ObjHigth = MJ_ExifReader.ExifRead.ObjHigth
-        sel.Kihon.ObjExif.objHiritsu = 600 / 400
-        ReDim sel.Size(1)
-        sel.Size(0).order = 3
-        MJ_Pram.SelImg = {sel}
-        MJ_Pram.IntBicPath = 0
+        ' Two photos read as s_003_Read reads them; the second is ordered three times in L and
+        ' opened from the order screen, which is disabled while the editor is open.
+        MJ_Pram.Dragfilelist.Add(MakePhoto(Path.Combine(Dir, "P1.jpg"), 600, 400))
+        MJ_Pram.Dragfilelist.Add(MakePhoto(Path.Combine(Dir, "P2.jpg"), 600, 400))
+        MJ_Pram.ReadDrive = ""
+        MJ_Pram.ShopInfo.ShopPrintSize = {Size("L", 127, 89), Size("2L", 178, 127)}
+        MJ_Pram.SelImg = Nothing
+        MJ_Pram.Page = 0
         MJ_Pram.InputSize = 0
-        NetPrintDX.My.MyProject.Forms.s_0051_BigRead.ShowDialog()
+        NetPrintDX.My.MyProject.Forms.s_003_Read.Show()
+        Assert.That(WaitUntil(Function() Application.OpenForms.OfType(Of s_004_Order600).Any AndAlso Not Application.OpenForms.OfType(Of s_003_Read).Any), [Is].True)
+        Order = NetPrintDX.My.MyProject.Forms.s_004_Order600
+        For i As Integer = 1 To 3
+            Click(Order.PlusBtn(Photo))
+        Next
+        Click(Order.PicBox(Photo))
         Editor = NetPrintDX.My.MyProject.Forms.s_005_600Big
-        Editor.Show()
+        Assert.That(MJ_Pram.IntBicPath, [Is].EqualTo(Photo))
+        Assert.That(Editor.Text, [Is].EqualTo("P2.jpg"))
+        Assert.That(Order.Enabled, [Is].False)
         Assert.That(WaitUntil(Function() Editor.Visible), [Is].True)
         Pump()
     End Sub
@@ -66,8 +61,8 @@ Public Class s_005_600BigTest
         Next
     End Sub
 
-    Private Shared Function Size(ByVal name As String, ByVal w As Single, ByVal h As Single, ByVal order As Integer) As MJ_Pram.STC_PrintSize
-        Return New MJ_Pram.STC_PrintSize With {.PrintName = name, .PrintSizeW = w, .PrintSizeH = h, .PrintHiritu = w / h, .Order = order}
+    Private Shared Function Size(ByVal name As String, ByVal w As Single, ByVal h As Single) As MJ_Pram.STC_PrintSize
+        Return New MJ_Pram.STC_PrintSize With {.PrintName = name, .PrintSizeW = w, .PrintSizeH = h, .PrintHiritu = w / h}
     End Function
 
     Private Shared Sub Mouse(ByVal c As Control, ByVal what As String, ByVal x As Integer, ByVal y As Integer)
@@ -81,14 +76,14 @@ Public Class s_005_600BigTest
     ''' <summary>The written file and the size entry: path, flag, pixel size and thumbnail.</summary>
     Private Function Written(ByVal folder As String, ByVal prefix As String, ByVal h As Integer) As Bitmap
         Assert.That(WaitUntil(Function() Editor.IsDisposed, 10), [Is].True, String.Join("|", Messages))
-        Dim s As MJ_Pram.STC_Size = MJ_Pram.SelImg(0).Size(0)
-        Assert.That(s.path.Replace("\", "/"), [Does].EndWith("/TempKako/" & folder & "/L/" & prefix & "_001P1.jpg"))
+        Dim s As MJ_Pram.STC_Size = MJ_Pram.SelImg(Photo).Size(0)
+        Assert.That(s.path.Replace("\", "/"), [Does].EndWith("/TempKako/" & folder & "/L/" & prefix & "_0001P2.jpg"))
         Assert.That(s.KakoFlg, [Is].True)
         Assert.That(s.H, [Is].EqualTo(h))
         Assert.That(s.W, [Is].EqualTo(CInt(h * 1.5)).Within(1))
         Assert.That(s.thumb.Width, [Is].EqualTo(175))
-        Assert.That(MJ_Pram.SelImg(0).Size(1).KakoFlg, [Is].False)
-        Assert.That(MJ_Pram.SelImg(0).Size(0).order, [Is].EqualTo(3))
+        Assert.That(MJ_Pram.SelImg(Photo).Size(1).KakoFlg, [Is].False)
+        Assert.That(MJ_Pram.SelImg(Photo).Size(0).order, [Is].EqualTo(3))
         Dim bmp As New Bitmap(s.path)
         Assert.That(bmp.Size, [Is].EqualTo(New Size(s.W, s.H)))
         Return bmp
@@ -197,11 +192,11 @@ Public Class s_005_600BigTest
         Assert.That(Ctl(Of RadioButton)("RadioButton1").Checked, [Is].True)
         Click(Ctl(Of Button)("Button1"))
         Assert.That(WaitUntil(Function() Editor.IsDisposed, 10), [Is].True)
-        Assert.That(MJ_Pram.SelImg(0).Size(0).order, [Is].EqualTo(4))
+        Assert.That(MJ_Pram.SelImg(Photo).Size(0).order, [Is].EqualTo(4))
         Assert.That(MJ_Pram.ShopInfo.ShopPrintSize(0).Order, [Is].EqualTo(4))
-        Assert.That(MJ_Pram.SelImg(0).Size(0).PrintDate, [Is].True)
-        Assert.That(MJ_Pram.SelImg(0).Size(1).PrintDate, [Is].False)
-        Assert.That(NetPrintDX.My.MyProject.Forms.s_004_Order600.Enabled, [Is].True)
+        Assert.That(MJ_Pram.SelImg(Photo).Size(0).PrintDate, [Is].True)
+        Assert.That(MJ_Pram.SelImg(Photo).Size(1).PrintDate, [Is].False)
+        Assert.That(Order.Enabled, [Is].True)
     End Sub
 
 End Class
