@@ -34,7 +34,8 @@ Public Class Start
 
     ''' <summary>
     ''' The shop data is one "name=value" a line; each print size is a line
-    ''' "size=name,width,height,channel" with the sizes in mm, the height the short side.
+    ''' "size=name,width,height,channel" with the sizes in mm, the height the short side. The FTP
+    ''' accounts (ftp, ftpusr, ftppas, secftp, secftpusr, secftppas) are kept in My.Settings.
     ''' </summary>
     Private Sub ShopRead(ByVal shopData As String)
         Dim sizes As New List(Of MJ_Pram.STC_PrintSize)
@@ -53,6 +54,8 @@ Public Class Start
                     MJ_Pram.ShopInfo.ShopUrl = kv(1)
                 Case "cus_id"
                     MJ_Pram.cus_info.ID = kv(1)
+                Case "ftp", "ftpusr", "ftppas", "secftp", "secftpusr", "secftppas"
+                    My.Settings(kv(0)) = kv(1)
                 Case "size"
                     Dim f() As String = kv(1).Split(","c)
                     Dim ps As New MJ_Pram.STC_PrintSize

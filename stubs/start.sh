@@ -1,9 +1,10 @@
 #!/usr/bin/env bash
 # Starts the program with its stand-ins: the order server (OrderServer, reached as the HTTP proxy
 # for orders.example) and the two FTP servers (Debian's python3-pyftpdlib) with the accounts,
-# ports and folders the settings name. Folders and the recorded registrations are under
-# ${NETPRINTDX_RUN:-/tmp/netprintdx}. Runs on the display, or under xvfb-run where there is none.
-# Stops the stand-ins when the program ends. Needs what `bash tests/run.sh` installs.
+# ports and folders that the order server's shop data (stubs/OrderServer/shop.txt) names. Folders
+# and the recorded registrations are under ${NETPRINTDX_RUN:-/tmp/netprintdx}. Runs on the display,
+# or under xvfb-run where there is none. Stops the stand-ins when the program ends. Needs what
+# `bash tests/run.sh` installs.
 set -euo pipefail
 cd "$(dirname "$0")/.."
 run=${NETPRINTDX_RUN:-/tmp/netprintdx}

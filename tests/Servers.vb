@@ -4,15 +4,15 @@ Imports System.Net.Sockets
 ''' <summary>
 ''' The stand-ins the tests run the program against: the order server (stubs/OrderServer, reached as
 ''' the HTTP proxy for orders.example) and the two FTP servers (Debian's python3-pyftpdlib) with the
-''' accounts and ports the settings name. Everything they keep lies under Root.
+''' accounts and ports the order server's shop data names. Everything they keep lies under Root.
 '''
 ''' API, for a test that sends an order:
 '''   Servers.Start()              starts whichever stand-in is not running (idempotent) and points
 '''                                the program at them (http_proxy, no_proxy for localhost). Call it
 '''                                first in each test or SetUp that needs them, before the run's
 '''                                first web request (Mono reads the proxy setting once).
-'''   Servers.FtpFolder(1)         folder of the first account  (settings ftp:    port 2121, netprint)
-'''   Servers.FtpFolder(2)         folder of the second account (settings secftp: port 2122, netprint2)
+'''   Servers.FtpFolder(1)         folder of the first account  (ftp:    port 2121, netprint)
+'''   Servers.FtpFolder(2)         folder of the second account (secftp: port 2122, netprint2)
 '''   Servers.Registrations()      the mode=gazoupin registrations recorded so far, oldest first, each
 '''                                a dictionary of its posted fields, decoded; lines of a many-line
 '''                                value (url) are joined with vbLf.

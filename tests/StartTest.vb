@@ -77,20 +77,6 @@ Public Class StartTest
     End Sub
 
     <Test>
-    Public Sub UnfinishedUploadIsFinishedOnTheNextStart()
-        SaveUnfinishedOrder("T0001")
-        Dim start As Start = NetPrintDX.My.MyProject.Forms.Start
-        start.Show()
-        Assert.That(WaitUntil(Function() start.IsDisposed, 60), [Is].True)
-        Assert.That(File.ReadAllText(Path.Combine(Servers.FtpFolder(2), "T0001/L/DCIM/001_a.jpg")), [Is].EqualTo("photo"))
-        Assert.That(File.ReadAllText(Path.Combine(Servers.FtpFolder(2), "T0001/order.txt")), [Is].EqualTo("order"))
-        Dim reg As Dictionary(Of String, String) = Servers.Registrations.Single
-        Assert.That(reg("url").Split(ChrW(10)), Has.Member("ftp://localhost:2122").And.Member("/T0001/L/DCIM/001_a.jpg").And.Member("/T0001/order.txt"))
-        Assert.That({reg("failname"), reg("cus_id"), reg("cname"), reg("naiyo")}, [Is].EqualTo({"T0001.FT", "1001", "山田 太郎", "L判 1枚"}))
-        Assert.That(NetPrintDX.My.MySettings.Default.okuridata, [Is].Empty)
-    End Sub
-
-    <Test>
     Public Sub WhereTheSecondFtpFailsTheFirstTakesTheOrder()
         Servers.Unreachable("ftp2")
         SaveUnfinishedOrder("T0002")

@@ -121,21 +121,40 @@ Public Class WholeOrderTest
     End Sub
 
     <Test>
-    Public Sub UnreachableUploadIsKeptForTheNextStart()
+    Public Sub UnreachableUploadIsFinishedOnTheNextStart()
         Servers.Unreachable("ftp1")
         Servers.Unreachable("ftp2")
         Dim start As Start = SendOrder()
+        Dim folder As String = MJ_Pram.FldName & ".ft"
         Assert.That(Application.OpenForms.OfType(Of s_008_Thanks).Any, [Is].False)
         Assert.That(start.IsDisposed, [Is].True)
-        Assert.That(Directory.Exists(Path.Combine(work, "Order", MJ_Pram.FldName & ".ft")), [Is].True)
+        Assert.That(Directory.Exists(Path.Combine(work, "Order", folder)), [Is].True)
         Assert.That(Directory.Exists(Path.Combine(work, "Order", MJ_Pram.FldName)), [Is].False)
         Assert.That(Servers.Registrations, [Is].Empty)
 
+        ' The next start reads the settings from the file.
         NetPrintDX.My.MySettings.Default.Reload()
-        Assert.That(NetPrintDX.My.MySettings.Default.okuridata, [Is].EqualTo(MJ_Pram.FldName & ".ft"))
-        Assert.That(NetPrintDX.My.MySettings.Default.okurizumi, [Is].Not.EqualTo(-1))
+        Assert.That(NetPrintDX.My.MySettings.Default.okuridata, [Is].EqualTo(folder))
         Assert.That(NetPrintDX.My.MySettings.Default.okurisakiName, [Is].EqualTo("山田太郎"))
         Assert.That(NetPrintDX.My.MySettings.Default.okurisakinaiyo, Does.StartWith("L判 3枚,2L判 1枚,"))
+        Servers.Start()
+        NetPrintDX.My.MyProject.Forms.s_031_backLoad = Nothing
+        start = NetPrintDX.My.MyProject.Forms.Start
+        start.Show()
+        Assert.That(WaitUntil(Function() start.IsDisposed, 60), [Is].True)
+        Assert.That(File.Exists(Path.Combine(Servers.FtpFolder(2), folder, "L判/DCIM/001_a.jpg")), [Is].True)
+        Dim reg As Dictionary(Of String, String) = Servers.Registrations.Single
+        Assert.That(reg("url").Split(ChrW(10)), Has.Member("ftp://localhost:2122").And.Member("/" & folder & "/注文書.txt"))
+        Assert.That({reg("failname"), reg("cus_id"), reg("cname"), reg("printcount")}, [Is].EqualTo({folder & ".FT", "1001", "山田太郎", "4"}))
+
+        ' The program saves its settings as it ends; the start after that has nothing to resume.
+        GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnShutdown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(NetPrintDX.My.MyProject.Application, Nothing)
+        NetPrintDX.My.MySettings.Default.Reload()
+        With NetPrintDX.My.MySettings.Default
+            Assert.That(.okuridata, [Is].Empty)
+            Assert.That({ .ftp, .ftpusr, .ftppas, .secftp, .secftpusr, .secftppas},
+                        [Is].EqualTo({"ftp://localhost:2121", "netprint", "netprint", "ftp://localhost:2122", "netprint2", "netprint2"}))
+        End With
     End Sub
 
 End Class

@@ -261,7 +261,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("ftp://localhost:2121")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property ftp() As String
             Get
                 Return CType(Me("ftp"),String)
@@ -273,7 +273,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("netprint")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property ftppas() As String
             Get
                 Return CType(Me("ftppas"),String)
@@ -285,7 +285,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("netprint")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property ftpusr() As String
             Get
                 Return CType(Me("ftpusr"),String)
@@ -297,7 +297,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("ftp://localhost:2122")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property secftp() As String
             Get
                 Return CType(Me("secftp"),String)
@@ -309,7 +309,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("netprint2")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property secftppas() As String
             Get
                 Return CType(Me("secftppas"),String)
@@ -321,7 +321,7 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("netprint2")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
         Public Property secftpusr() As String
             Get
                 Return CType(Me("secftpusr"),String)
