@@ -63,8 +63,7 @@ Public Class Choise_Drop
 
     Private Sub Choise_Drop_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ListBox1.Items.Clear()
-        ' Only a list of two or more entries is cleared; a single entry is kept.
-        If Dragfilelist.Count > 1 Then
+        If Dragfilelist.Count > 0 Then
             Dragfilelist.Clear()            
         End If
     End Sub

@@ -92,9 +92,9 @@ Module MJ_Func
         Dim Res As Integer = 0
         Dim re As Integer = 0
         ' Throws DivideByZeroException when orderBoxCount is 0. With orderBoxCount 10, No 25 gives
-        ' 3 and No 5 gives 0.
+        ' 3, No 20 gives 2 and No 5 gives 1.
         Res = Math.DivRem(No, orderBoxCount, re)
-        If Res = 0 Then
+        If re = 0 Then
             Return Res
         Else
             Return Res + 1

@@ -1,9 +1,9 @@
 Module MJ_Net
     Public Const webErr1 As String = "サーバーへ接続することができません。インターネット回線を確認してください"
-    Private Declare Function FtpDeletefile Lib "wininet.dll" Alias "FtpDeleteFileA" (ByVal hConnect As Long, ByVal lpszFileName As String) As Boolean
-    Private Declare Function InternetOpen Lib "wininet.dll" Alias "InternetOpenA" (ByVal lpszAgent As String, ByVal dwAccessType As Long, ByVal lpszProxyName As String, ByVal lpszProxyBypass As String, ByVal dwFlags As Long) As Long
-    Private Declare Function InternetConnect Lib "wininet.dll" Alias "InternetConnectA" (ByVal hInternet As Long, ByVal lpszServerName As String, ByVal nServerPort As Integer, ByVal lpszUsername As String, ByVal lpszPassword As String, ByVal dwService As Long, ByVal dwFlags As Long, ByVal dwContext As Long) As Long
-    Private Declare Function InternetCloseHandle Lib "wininet.dll" (ByVal hInternet As Long) As Integer
+    Private Declare Function FtpDeletefile Lib "wininet.dll" Alias "FtpDeleteFileA" (ByVal hConnect As IntPtr, ByVal lpszFileName As String) As Boolean
+    Private Declare Function InternetOpen Lib "wininet.dll" Alias "InternetOpenA" (ByVal lpszAgent As String, ByVal dwAccessType As Integer, ByVal lpszProxyName As String, ByVal lpszProxyBypass As String, ByVal dwFlags As Integer) As IntPtr
+    Private Declare Function InternetConnect Lib "wininet.dll" Alias "InternetConnectA" (ByVal hInternet As IntPtr, ByVal lpszServerName As String, ByVal nServerPort As Integer, ByVal lpszUsername As String, ByVal lpszPassword As String, ByVal dwService As Integer, ByVal dwFlags As Integer, ByVal dwContext As IntPtr) As IntPtr
+    Private Declare Function InternetCloseHandle Lib "wininet.dll" (ByVal hInternet As IntPtr) As Integer
     Private Const INTERNET_OPEN_TYPE_DIRECT As Long = 1
     Private Const INTERNET_OPEN_TYPE_PRECONFIG As Long = 0
     Private Const INTERNET_OPEN_TYPE_PROXY As Long = 3
@@ -19,8 +19,8 @@ Module MJ_Net
     Private Const INTERNET_SERVICE_HTTP As Long = 3
     Private Const INTERNET_FLAG_PASSIVE As Integer = &H8000000
 
-    Private lngWinINet As Long
-    Private lngFtpHnd As Long
+    Private lngWinINet As IntPtr
+    Private lngFtpHnd As IntPtr
 
     Public Function WebReadUTF8(ByVal ReqUrl As String, ByVal ReqPostData As Hashtable, ByRef ReqReturnData As String) As Boolean
         Try
@@ -193,6 +193,8 @@ MJERR01_point:
                     Return (False)
                 End If
             End If
+            ' A refused connection or a failed login does not show that the folder is there.
+            Return False
         Finally
             If Not myRes Is Nothing Then
                 myRes.Close()
@@ -272,6 +274,7 @@ MJH_Msgbox02:
             MsgBox(String.Format("{0}: {1}", CInt(res.StatusCode), _
                 res.StatusDescription))
             res.Close()
+            FTP_fileDel = True
         Catch ex As Exception
         End Try
     End Function
@@ -477,7 +480,7 @@ MJH_Msgbox01:
     End Function
 
     Public Function fcFTPConnect(ByVal Server As String, ByVal User As String, ByVal Psw As String) As Long
-        lngFtpHnd = InternetConnect(lngWinINet, Server, INTERNET_DEFAULT_FTP_PORT, User, Psw, INTERNET_SERVICE_FTP, 0, 0)
+        lngFtpHnd = InternetConnect(lngWinINet, Server, INTERNET_DEFAULT_FTP_PORT, User, Psw, INTERNET_SERVICE_FTP, 0, IntPtr.Zero)
         fcFTPConnect = Err.LastDllError
     End Function
 

@@ -29,11 +29,11 @@ Public Class s_004_Order600
 
     ''' <summary>
     ''' Shows one page of SelImg in the chosen print size (InputSize) and keeps it as MJ_Pram.Page.
-    ''' Pages count from 1; Info_Page gives 0 for the first page, so 0 shows page 1. A page past the
+    ''' Pages count from 1; Info_Page gives the number of pages, and 0 shows page 1. A page past the
     ''' last shows the last. Example: 25 photos make 3 pages, page 3 holds photos 20 to 24.
     ''' </summary>
     Public Sub Hyouji(ByVal Page As Integer)
-        Dim Last As Integer = Info_Page(SelImg.Length - 1, BoxCount)
+        Dim Last As Integer = Info_Page(SelImg.Length, BoxCount)
         If Page > Last Then Page = Last
         If Page < 1 Then Page = 1
         MJ_Pram.Page = Page

@@ -83,7 +83,7 @@ Public Class s_0061_ReCheck
                 gr.DrawString(msg(Y), mFont4, Brushes.Black, wX, hY)
                 hY = hY + sSize.Height + 1
             Next
-            sSize = FncStrSize(gr, msg(4), mFont3)
+            sSize = FncStrSize(gr, msg(4), mFont4)
             gr.DrawString(msg(4), mFont4, Brushes.Black, wX, hY)
             hY = hY + sSize.Height + 5
 
@@ -119,7 +119,7 @@ Public Class s_0061_ReCheck
                 hY = hY + sSize.Height + 1
             Next
 
-            sSize = FncStrSize(gr, msg(4), mFont3)
+            sSize = FncStrSize(gr, msg(4), mFont4)
             gr.DrawString(msg(4), mFont4, Brushes.Black, wX, hY)
             hY = hY + sSize.Height + 5
 

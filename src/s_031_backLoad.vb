@@ -30,7 +30,8 @@ Public Class s_031_backLoad
 
 
     ''' <summary>
-    ''' Every loop in this form polls GoFlg, and only Button1 and ftp_upload set it to False.
+    ''' Every loop in this form polls GoFlg, and only Button1, ftp_upload and FTP_UP (for a missing
+    ''' order folder) set it to False.
     ''' </summary>
     Private Sub s_031_backLoad_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         GoFlg = True
@@ -66,8 +67,8 @@ Public Class s_031_backLoad
 
     ''' <summary>
     ''' Reports its outcome through err: False on the first failed make-directory or upload, True
-    ''' after a full pass. The caller passes err in as True, so an early exit that does not assign
-    ''' err leaves it True.
+    ''' after a full pass. The caller passes err in as True. When the saved order folder is gone,
+    ''' the order is given up as the stop button gives it up: GoFlg is cleared.
     ''' </summary>
     Private Function FTP_UP(ByRef err As Boolean, Optional ByVal secURL As String = "", Optional ByVal secuser As String = "", Optional ByVal secpass As String = "", Optional ByVal retake As Boolean = False) As Boolean
         Dim FileNum As Integer
@@ -113,7 +114,7 @@ Public Class s_031_backLoad
             Me.Close()
             Start.Close()
 
-
+            GoFlg = False
             Exit Function
         End If
 
@@ -457,9 +458,8 @@ Public Class s_031_backLoad
             Dim result As String = ""
             Dim ret As Boolean = False
             Dim c As Integer
-            ' Makes up to three attempts with 500 ms after each failure, including the last. The
-            ' success message and the settings reset below run whether or not registration
-            ' succeeded.
+            ' Makes up to three attempts with 500 ms after each failure, including the last. When
+            ' all fail, the settings are kept, so the next start sends and registers the order again.
             For c = 0 To 2
                 If MJ_Net.WebReadUTF8(MJ_Pram.URL, hash, result) = False Then
                     System.Threading.Thread.Sleep(500)
@@ -472,6 +472,11 @@ Public Class s_031_backLoad
                 End If
             Next
             hash.Clear()
+            If ret = False Then
+                Me.Close()
+                Start.Close()
+                Exit Sub
+            End If
 
             MsgBox("データの送信が正常に完了しました" & vbCrLf _
                 & "送信されたデータは【Cドライブの中にあるOrder】と書かれているフォルダにコピーされています")

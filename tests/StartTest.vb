@@ -91,6 +91,34 @@ Public Class StartTest
     End Sub
 
     <Test>
+    Public Sub AMissingOrderFolderIsGivenUpNotRegistered()
+        SaveUnfinishedOrder("T0003")
+        Directory.Delete(Path.Combine(work, "Order", "T0003"), True)
+        Dim start As Start = NetPrintDX.My.MyProject.Forms.Start
+        start.Show()
+        Assert.That(WaitUntil(Function() start.IsDisposed, 30), [Is].True)
+        Assert.That(Messages, [Is].EqualTo({"前回作成した注文データが見つかりませんでした。" & vbCrLf & "大変申し訳ございませんが、最初からオーダーしてください"}))
+        Assert.That(Servers.Registrations, [Is].Empty)
+        Assert.That(NetPrintDX.My.MySettings.Default.okuridata, [Is].Empty)
+    End Sub
+
+    <Test>
+    Public Sub AFailedRegistrationIsKeptForTheNextStart()
+        SaveUnfinishedOrder("T0004")
+        ' The order server goes away once the sign-in is done and the upload has begun.
+        Dim cut As New Timer With {.Interval = 20}
+        AddHandler cut.Tick, Sub() If Application.OpenForms.OfType(Of s_031_backLoad).Any Then Servers.Unreachable("order")
+        cut.Start()
+        Dim start As Start = NetPrintDX.My.MyProject.Forms.Start
+        start.Show()
+        Assert.That(WaitUntil(Function() start.IsDisposed, 90), [Is].True)
+        cut.Dispose()
+        Assert.That(File.ReadAllText(Path.Combine(Servers.FtpFolder(2), "T0004/order.txt")), [Is].EqualTo("order"))
+        Assert.That(Messages, [Is].EqualTo({"データ送信は完了しましたが、注文登録の最終処理に失敗しました"}))
+        Assert.That(NetPrintDX.My.MySettings.Default.okuridata, [Is].EqualTo("T0004"))
+    End Sub
+
+    <Test>
     Public Sub OrderStopRemovesTempKako()
         Directory.CreateDirectory("TempKako/Trim")
         File.WriteAllText("TempKako/Trim/a.jpg", "x")

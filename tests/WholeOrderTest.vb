@@ -135,7 +135,7 @@ Public Class WholeOrderTest
         ' The next start reads the settings from the file.
         NetPrintDX.My.MySettings.Default.Reload()
         Assert.That(NetPrintDX.My.MySettings.Default.okuridata, [Is].EqualTo(folder))
-        Assert.That(NetPrintDX.My.MySettings.Default.okurizumi, [Is].Not.EqualTo(-1))
+        Assert.That(NetPrintDX.My.MySettings.Default.okurizumi, [Is].EqualTo(0))
         Assert.That(NetPrintDX.My.MySettings.Default.okurisakiName, [Is].EqualTo("山田太郎"))
         Assert.That(NetPrintDX.My.MySettings.Default.okurisakinaiyo, Does.StartWith("L判 3枚,2L判 1枚,"))
         Servers.Start()

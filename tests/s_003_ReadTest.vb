@@ -131,6 +131,8 @@ Public Class s_003_ReadTest
         DropAndOrder(Path.Combine(Dir, "1.jpg"))
         Dim kept As MJ_Pram.STC_SelImg = MJ_Pram.SelImg(0)
         MJ_Pram.SelImg(0).Size(1).order = 3
+        ' A list left over from an earlier pass is not read again.
+        MJ_Pram.Dragfilelist.Add(Path.Combine(Dir, "1.jpg"))
 
         DropAndOrder(Path.Combine(Dir, "12.jpg"))
 

@@ -98,6 +98,7 @@ Public Class s_004_Order600Test
 
     <Test>
     Public Sub PagesOfMorePhotosThanOnePageHolds()
+        Assert.That({Info_Page(20, 10), Info_Page(5, 10)}, [Is].EqualTo({2, 1}))
         Dim f As s_004_Order600 = Open(25, 1)
         Assert.That(MJ_Pram.Page, [Is].EqualTo(1))
         Assert.That(f.Label3.Text, [Is].EqualTo("1 / 3 ページ"))
