@@ -834,6 +834,8 @@ Module MJ_ExifReader
             ExifRead.ObjExif.ExifMeter = FncExif(Img, ET_MeteringMode, exifIDPc)
 
         Catch ex As Exception
+            If Img IsNot Nothing Then Img.Dispose()
+            If stream IsNot Nothing Then stream.Dispose()
             stream = System.IO.File.OpenRead(obj)
             Try
                 Img = System.Drawing.Image.FromStream(stream, False, True)
@@ -848,11 +850,15 @@ Module MJ_ExifReader
                 ExifRead.ObjExif.ExifIso = ""
                 ExifRead.ObjExif.ExifIso = ""
                 ExifRead.ObjExif.ExifSSpeed = ""
+                ExifRead.ObjExif.ExifLens = ""
+                ExifRead.ObjExif.ExifEV = ""
+                ExifRead.ObjExif.ExifMeter = ""
+                ExifRead.ObjExif.ExifThumb = Nothing
                 Exit Sub
 
             End Try
 
-            ExifRead.ObjGaso = ExifRead.ObjWidth * ExifRead.ObjHigth * 0.0001       'ピクセル数
+            ExifRead.ObjGaso = Img.Width * Img.Height * 0.0001       'ピクセル数
             ExifRead.ObjHigth = Img.Height                      'イメージの高さ
             ExifRead.ObjWidth = Img.Width                       'イメージの幅
             ExifRead.ObjExif.ExifCamera = ""
@@ -862,6 +868,10 @@ Module MJ_ExifReader
             ExifRead.ObjExif.ExifIso = ""
             ExifRead.ObjExif.ExifIso = ""
             ExifRead.ObjExif.ExifSSpeed = ""
+            ExifRead.ObjExif.ExifLens = ""
+            ExifRead.ObjExif.ExifEV = ""
+            ExifRead.ObjExif.ExifMeter = ""
+            ExifRead.ObjExif.ExifThumb = Nothing
         Finally
             If Img IsNot Nothing Then
                 Img.Dispose()
@@ -914,7 +924,7 @@ Module MJ_ExifReader
         Dim s As String = ""
         Try
             Dim indexNo As Integer = Array.IndexOf(Idlist, pi)
-            If 0 < indexNo Then
+            If 0 <= indexNo Then
                 Dim pItem As PropertyItem = bmp.PropertyItems(indexNo)
                 Dim pType As String = pItem.Type.ToString("0")
                 Dim bytes() As Byte = pItem.Value

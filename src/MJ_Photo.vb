@@ -48,6 +48,7 @@ Module MJ_Photo
                 ' a separate Image.
                 spImabuf = DirectCast(ip.ConvertFrom(b), Image)
             End If
+            original.Dispose()
             Return spImabuf
         End Using
     End Function
@@ -167,12 +168,12 @@ Module MJ_Photo
                         B += Color.B * Kernel(kx, ky)
                     Next
                 Next
-                'GET値を該当ピクセルに適正範囲で割り当て
+                'GET値を該当ピクセルに適正範囲で割り当て（窓は x - 1 から始まるので、その中心は x + KernelSize \ 2 - 1）
                 R = RGBRange((R + RUpper) \ Weight)
                 G = RGBRange((G + GUpper) \ Weight)
                 B = RGBRange((B + BUpper) \ Weight)
 
-                DestImage.SetPixel(x, y, System.Drawing.Color.FromArgb(R, G, B))
+                DestImage.SetPixel(x + KernelSize \ 2 - 1, y + KernelSize \ 2 - 1, System.Drawing.Color.FromArgb(R, G, B))
             Next
         Next
         ' Source is the caller's image, so the caller must not use it after this call.

@@ -44,6 +44,7 @@ Public Class s_0051_BigRead
             If subBitmap IsNot Nothing Then
                 subBitmap.Dispose()
                 subBitmap = Nothing
+                fs.Dispose()
             End If
         Next i
 

@@ -524,7 +524,7 @@ Partial Public Class s_005_600Big
                 g.FillRectangle(Brushes.White, 0, 0, NewSoruceIMG.Width, NewSoruceIMG.Height)
                 ' The order translate, scale, rotate, then draw centred on the origin makes
                 ' scaling and rotation pivot on the image centre plus the user's offset.
-                g.TranslateTransform(CenterWid + (TrimLR * Hiritu), CenterHei + (TrimUpDown * Hiritu))
+                g.TranslateTransform(CenterWid + (TrimLR * Hiritu), CenterHei + (TrimUpDown * Hiritu3))
                 g.ScaleTransform(CType(TrimScale, Single), CType(TrimScale, Single))
 
                 g.RotateTransform(TrimAngle)
@@ -554,7 +554,7 @@ Partial Public Class s_005_600Big
 
         g.Dispose()
 
-        ReadName = "/TempKako" & Trim(MJ_Pram.ShopInfo.ShopPrintSize(TempInput).PrintName) &
+        ReadName = "/TempKako/" & Trim(MJ_Pram.ShopInfo.ShopPrintSize(TempInput).PrintName) &
                             "/T_" & MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjRead_No &
                             MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjOnly_Filename
 
@@ -590,7 +590,7 @@ Partial Public Class s_005_600Big
 
         '============================================================
 
-        My.Computer.FileSystem.DeleteFile(SanImgName & ReadName)
+        If GetUp = True Then My.Computer.FileSystem.DeleteFile(SanImgName & ReadName)
 
         ' The old thumbnail is disposed before being replaced.
         If Not MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).thumb Is Nothing Then
@@ -600,7 +600,7 @@ Partial Public Class s_005_600Big
 
         MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).thumb = MJ_Thumb.TH_FncThumb(NewSoruceIMG, 175, 118)
         '-------------------------------------------------
-        MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).path = SanImgName & OldImgName
+        MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).path = SanImgName & If(GetUp, OldImgName, ReadName)
         MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).KakoFlg = True
         MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).H = NewSoruceIMG.Height
         MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).W = NewSoruceIMG.Width

@@ -77,7 +77,7 @@ Partial Public Class s_005_600Big
                 ImgStream.Flush()
                 ImgStream.Dispose()
                 ImgStream = Nothing
-                Dim Xpath2 As String = "/TempKako" & Trim(MJ_Pram.ShopInfo.ShopPrintSize(TempInput).PrintName) & "/C_" & MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjRead_No & MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjOnly_Filename
+                Dim Xpath2 As String = "/TempKako/" & Trim(MJ_Pram.ShopInfo.ShopPrintSize(j).PrintName) & "/C_" & MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjRead_No & MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjOnly_Filename
                 '加工後ファイルの保存
                 MJ_Thumb.TH_hozon_ImageNonDespose(Bmp, Path & Xpath2)
 
@@ -96,8 +96,8 @@ Partial Public Class s_005_600Big
                 If OK_FLG = False Then
                     MsgBox("CPの不具合が発生しましたので、加工がうまくいかない可能性があります" & vbCrLf & "念のためもう一度拡大画面で確認してください")
                 End If
-                ' The intermediate file is deleted whether or not the copy succeeded.
-                My.Computer.FileSystem.DeleteFile(Path & Xpath2)
+                ' The passing copy is deleted once copied; after a failed copy it is kept as the size's file.
+                If OK_FLG = True Then My.Computer.FileSystem.DeleteFile(Path & Xpath2)
 
                 ' H and W record the print-resolution pixel size, not the preview size.
                 MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(j).H = Bmp.Height
@@ -112,7 +112,7 @@ Partial Public Class s_005_600Big
                 MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(j).thumb = MJ_Thumb.TH_FncThumb(Bmp, 175, 118)
                 ' Setting path and KakoFlg makes later edits of this size start from this saved
                 ' file.
-                MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(j).path = Path & Xpath
+                MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(j).path = Path & If(OK_FLG, Xpath, Xpath2)
                 MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(j).KakoFlg = True
 
                 Bmp.Dispose()

@@ -75,10 +75,9 @@ Partial Public Class s_005_600Big
             Dim ptLast As PointF
             Dim pt As PointF
             For LinC = 0 To RakugakiLine.Length - 1
-                ' Smoothing is chosen from the colour currently selected, not from the stored
-                ' stroke's colour.
-                If RakugakiColor <> Color.Silver Then R_g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-                If RakugakiColor = Color.Silver Then R_g.SmoothingMode = Drawing2D.SmoothingMode.None
+                ' Smoothing is chosen from the stored stroke's colour, as it was drawn.
+                If RakugakiLine(LinC).Lin_Color <> Color.Silver Then R_g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
+                If RakugakiLine(LinC).Lin_Color = Color.Silver Then R_g.SmoothingMode = Drawing2D.SmoothingMode.None
                 Dim R_pen = New Pen(RakugakiLine(LinC).Lin_Color, RakugakiLine(LinC).Lin_Bold)
                 Dim Line_brush As New SolidBrush(RakugakiLine(LinC).Lin_Color)
 
@@ -146,11 +145,13 @@ Partial Public Class s_005_600Big
     '点線
     Private Sub RadioButton13_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton13.CheckedChanged
         InputLine = 1
+        RakugakiColor = Button38.BackColor
         PictureBox2.Refresh()
     End Sub
     '市松
     Private Sub RadioButton18_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton18.CheckedChanged
         InputLine = 3
+        RakugakiColor = Button38.BackColor
         PictureBox2.Refresh()
     End Sub
 
@@ -163,10 +164,12 @@ Partial Public Class s_005_600Big
 
     Private Sub RadioButton11_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton11.CheckedChanged
         InputLine = 5
+        RakugakiColor = Button38.BackColor
         PictureBox2.Refresh()
     End Sub
     Private Sub RadioButton17_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton17.CheckedChanged
         InputLine = 7
+        RakugakiColor = Button38.BackColor
         PictureBox2.Refresh()
     End Sub
 

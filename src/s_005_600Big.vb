@@ -110,7 +110,7 @@ Partial Public Class s_005_600Big
 
         If Me.RakugakiLine IsNot Nothing Then
             For i = 0 To Me.RakugakiLine.Length - 1
-                Me.RakugakiLine(i).Lin.Clear()
+                If Me.RakugakiLine(i).Lin IsNot Nothing Then Me.RakugakiLine(i).Lin.Clear()
                 Me.RakugakiLine(i).Lin = Nothing
                 Me.RakugakiLine(i).Lin_Color = Nothing
                 Me.RakugakiLine(i).Lin_Bold = Nothing
@@ -413,6 +413,7 @@ Partial Public Class s_005_600Big
         If Me.TabSelect = False Then
             Me.TabControl1.SelectTab(Me.TabCon)
             Me.TabSelect = True
+            Exit Sub
         End If
 
         ' Rakugaki follows the selected tab, so the drawing overlay is painted only on tab 3.
@@ -547,12 +548,14 @@ Partial Public Class s_005_600Big
                 ' with TrimScale.
                 Dim SzX As Integer = CInt(Me.PictureBox1.Width / 2 + BigImg_W_temp / 4 * 1)
                 Dim SzY As Integer = CInt(Me.PictureBox1.Height / 2 + BigImg_H_temp / 13 * 5)
-                g.DrawString(MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjExif.ExifDate, _
-                        New System.Drawing.Font("ＭＳ　ゴシック", _
-                        CSng(15 * Me.TrimScale), Drawing.FontStyle.Bold), _
+                Using dateFont As New System.Drawing.Font("ＭＳ　ゴシック", _
+                        CSng(15 * Me.TrimScale), Drawing.FontStyle.Bold)
+                    g.DrawString(MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjExif.ExifDate, _
+                        dateFont, _
                         Brushes.Blue, _
                         CSng(SzX), _
                         CSng(SzY))
+                End Using
             End If
 
 

@@ -54,8 +54,7 @@ Public Class s_005_600BigTest
         MJ_Pram.IntBicPath = SavedBicPath : MJ_Pram.InputSize = SavedInput : MJ_Pram.Page = SavedPage
         MJ_Pram.BigImg = SavedBig
         If Directory.Exists(Dir) Then Directory.Delete(Dir, True)
-        ' The editor writes under the start-up folder, in TempKako and (for its passing copies)
-        ' TempKako<size name>.
+        ' The editor writes under the start-up folder, in TempKako.
         For Each kako As String In Directory.GetDirectories(Application.StartupPath, "TempKako*")
             Directory.Delete(kako, True)
         Next
@@ -120,7 +119,21 @@ Public Class s_005_600BigTest
         End Using
     End Sub
 
-    ''' <summary>Leaving a tab with work not confirmed: Cancel stays, Yes confirms and closes.</summary>
+    ''' <summary>Colour, where the copy into its folder fails: the passing copy is kept as the print.</summary>
+    <Test>
+    Public Sub ColourKeptWhereItsCopyFails()
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "TempKako/Clr/L/C_0001P2.jpg"))
+        Ctl(Of TabControl)("TabControl1").SelectedIndex = 1
+        Ctl(Of NumericUpDown)("NumericUpDown1").Value = 10
+        Click(Ctl(Of Button)("Button23"))
+        Assert.That(WaitUntil(Function() Editor.IsDisposed, 10), [Is].True)
+        Dim s As MJ_Pram.STC_Size = MJ_Pram.SelImg(Photo).Size(0)
+        Assert.That(s.path.Replace("\", "/"), [Does].EndWith("/TempKako/L/C_0001P2.jpg"))
+        Assert.That(File.Exists(s.path), [Is].True)
+        Assert.That(Messages.Last, [Does].StartWith("CPの不具合"))
+    End Sub
+
+    ''' <summary>Leaving a tab with work not confirmed, or the editor: Cancel stays, Yes confirms and closes.</summary>
     <Test>
     Public Sub LeavingATabAsksFirst()
         Click(Ctl(Of Button)("Button11"))
@@ -128,10 +141,13 @@ Public Class s_005_600BigTest
         Answers.Enqueue("Cancel")
         tabs.SelectedIndex = 1
         Assert.That(tabs.SelectedIndex, [Is].EqualTo(0))
+        Answers.Enqueue("Cancel")
+        Click(Ctl(Of Button)("Button1"))
+        Assert.That(Editor.IsDisposed, [Is].False)
         Answers.Enqueue("Yes")
         tabs.SelectedIndex = 2
         Written("Trim", "T", 1121).Dispose()
-        Assert.That(Messages.Count, [Is].EqualTo(2))
+        Assert.That(Messages.Count, [Is].EqualTo(3))
     End Sub
 
     ''' <summary>Text: typed, enlarged and confirmed, it is in the middle of the print.</summary>
@@ -163,6 +179,8 @@ Public Class s_005_600BigTest
             Mouse(pb, "Move", x, 100)
         Next
         Mouse(pb, "Up", 300, 100)
+        ' The straight line, chosen after the silver style, is drawn in the chosen colour again.
+        Click(Ctl(Of RadioButton)("RadioButton12"))
         Click(Ctl(Of RadioButton)("RadioButton17"))
         Mouse(pb, "Down", 100, 300)
         Mouse(pb, "Move", 200, 300)
