@@ -83,7 +83,7 @@ Public Class s_004_Order600
 
     ''' <summary>
     ''' Opens the photo in the editor. The order screen stays disabled until the editor's
-    ''' FormClosing enables it again and redraws MJ_Pram.Page.
+    ''' FormClosing redraws MJ_Pram.Page and enables it again.
     ''' </summary>
     Private Sub PicBox_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         MJ_Pram.IntBicPath = (MJ_Pram.Page - 1) * BoxCount + CInt(sender.Tag)

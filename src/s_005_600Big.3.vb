@@ -574,9 +574,9 @@ Partial Public Class s_005_600Big
         Lin = New ArrayList '表示される描き込み線
 
         For i As Integer = 0 To RakugakiLine.Length - 1
-            ' The current RakugakiColor decides smoothing for every stroke. Silver is drawn
-            ' without anti-aliasing, and every other colour is drawn with it.
-            If RakugakiColor <> Color.Silver Then
+            ' Each stroke's own colour decides its smoothing. Silver is drawn without
+            ' anti-aliasing, and every other colour is drawn with it.
+            If RakugakiLine(i).Lin_Color <> Color.Silver Then
                 g.SmoothingMode = SmoothingMode.AntiAlias
             Else
                 g.SmoothingMode = SmoothingMode.None

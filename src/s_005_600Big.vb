@@ -124,8 +124,10 @@ Partial Public Class s_005_600Big
             s_004_Order600.Show()
         End If
 
-        s_004_Order600.Enabled = True
+        ' The page is redrawn before the screen is enabled: enabling repaints it at once, and the
+        ' thumbnail it showed may have been replaced and disposed by this edit.
         s_004_Order600.Hyouji(MJ_Pram.Page)
+        s_004_Order600.Enabled = True
 
         Me.ComboBox1.Items.Clear()
 

@@ -100,6 +100,24 @@ Public Class s_005_600BigTest
         End Using
     End Sub
 
+    ''' <summary>A second edit of the same photo and size: the order screen stays and shows its thumbnail.</summary>
+    <Test>
+    Public Sub SecondEditKeepsTheOrderScreen()
+        Click(Ctl(Of Button)("Button11"))
+        Click(Ctl(Of Button)("Button16"))
+        Click(Ctl(Of Button)("Button17"))
+        Written("Trim", "T", 1121).Dispose()
+        Click(Order.PicBox(Photo))
+        Editor = NetPrintDX.My.MyProject.Forms.s_005_600Big
+        Assert.That(WaitUntil(Function() Editor.Visible), [Is].True)
+        Ctl(Of TabControl)("TabControl1").SelectedIndex = 1
+        Ctl(Of NumericUpDown)("NumericUpDown1").Value = 10
+        Click(Ctl(Of Button)("Button23"))
+        Written("Clr", "C", 1051).Dispose()
+        Assert.That(Order.IsDisposed, [Is].False)
+        Assert.That(Order.PicBox(Photo).Image, [Is].SameAs(MJ_Pram.SelImg(Photo).Size(0).thumb))
+    End Sub
+
     ''' <summary>Colour: the number boxes, confirmed, give a redder print.</summary>
     <Test>
     Public Sub ColourByNumberBoxes()
