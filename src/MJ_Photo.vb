@@ -168,11 +168,12 @@ Module MJ_Photo
                         B += Color.B * Kernel(kx, ky)
                     Next
                 Next
-                'GET値を該当ピクセルに適正範囲で割り当て（窓は x - 1 から始まるので、その中心は x + KernelSize \ 2 - 1）
+                'GET値を該当ピクセルに適正範囲で割り当て
                 R = RGBRange((R + RUpper) \ Weight)
                 G = RGBRange((G + GUpper) \ Weight)
                 B = RGBRange((B + BUpper) \ Weight)
 
+                ' The window starts at x - 1, so its centre is x + KernelSize \ 2 - 1.
                 DestImage.SetPixel(x + KernelSize \ 2 - 1, y + KernelSize \ 2 - 1, System.Drawing.Color.FromArgb(R, G, B))
             Next
         Next

@@ -96,7 +96,8 @@ Partial Public Class s_005_600Big
                 If OK_FLG = False Then
                     MsgBox("CPの不具合が発生しましたので、加工がうまくいかない可能性があります" & vbCrLf & "念のためもう一度拡大画面で確認してください")
                 End If
-                ' The passing copy is deleted once copied; after a failed copy it is kept as the size's file.
+                ' The passing copy is deleted once copied; after a failed copy it is kept as the
+                ' size's file.
                 If OK_FLG = True Then My.Computer.FileSystem.DeleteFile(Path & Xpath2)
 
                 ' H and W record the print-resolution pixel size, not the preview size.
