@@ -455,9 +455,6 @@ Partial Public Class s_005_600Big
                 BigImg_H_temp = CInt(BigImg_W_temp / TempHiritu)
             End If
 
-            'イ 現在設定すべきなのは「トリミング枠」です
-
-
             Dim myPen As New Pen(System.Drawing.Color.FromArgb(160, System.Drawing.Color.Red), 3)
 
             ' The order is translate, then scale, then rotate, so the image turns and grows about
@@ -575,9 +572,6 @@ Partial Public Class s_005_600Big
                 BigImg_W_temp = Me.PictureBox1.Width
                 BigImg_H_temp = CInt(BigImg_W_temp / TempHiritu)
             End If
-
-            'イ 現在設定すべきなのは「トリミング枠」です
-
 
             Dim myPen As New Pen(System.Drawing.Color.FromArgb(160, System.Drawing.Color.Red), 3)
 
