@@ -24,13 +24,12 @@ Module MJ_Net
 
     Public Function WebReadUTF8(ByVal ReqUrl As String, ByVal ReqPostData As Hashtable, ByRef ReqReturnData As String) As Boolean
         Try
-            Dim EncodeSJIS As Text.Encoding = System.Text.Encoding.GetEncoding("UTF-8")
+            Dim EncodeUTF8 As Text.Encoding = System.Text.Encoding.GetEncoding("UTF-8")
             'character encodings
             Dim webReq As System.Net.HttpWebRequest
-            Dim RetStr As String
             Dim i As Integer
             Dim txPOSTData As String
-            Dim txPOSTData2 As String, postData As Byte()
+            Dim postData As Byte()
             Dim f As IO.StreamReader
             Dim streamObj As IO.Stream
             Dim reqStreamObj As IO.Stream
@@ -40,7 +39,7 @@ Module MJ_Net
             webReq.ProtocolVersion = Net.HttpVersion.Version10
             txPOSTData = ""
             For Each Data As DictionaryEntry In ReqPostData
-                txPOSTData = txPOSTData + Data.Key.ToString & "=" & System.Web.HttpUtility.UrlEncode(Data.Value.ToString, EncodeSJIS) & "&"
+                txPOSTData = txPOSTData + Data.Key.ToString & "=" & System.Web.HttpUtility.UrlEncode(Data.Value.ToString, EncodeUTF8) & "&"
             Next
             i = txPOSTData.Length
             txPOSTData = txPOSTData.Substring(0, i - 1)
@@ -53,7 +52,7 @@ Module MJ_Net
             reqStreamObj.Close()
             httpObj = webReq.GetResponse()
             streamObj = httpObj.GetResponseStream()
-            f = New IO.StreamReader(streamObj, EncodeSJIS)
+            f = New IO.StreamReader(streamObj, EncodeUTF8)
             ReqReturnData = f.ReadToEnd()
             httpObj.Close()
             f.Close()
@@ -311,7 +310,6 @@ MJH_Msgbox02:
                 System.Threading.Thread.Sleep(4000)
             End If
             Try
-                Dim filename = "test.txt"
                 myReq = Nothing
                 myReq = CType(System.Net.WebRequest.Create(uri), System.Net.FtpWebRequest)
                 myReq.Credentials = New System.Net.NetworkCredential(StrID, StrPass)
@@ -492,8 +490,7 @@ MJH_Msgbox01:
     Public Function fcInternetOpen() As Long
         Dim nullStr As String = Nothing
         Dim nullLng As Long = Nothing
-        Dim nullInt As String = Nothing
-        lngWinINet = InternetOpen(nullStr, INTERNET_OPEN_TYPE_PRECONFIG, nullInt, nullStr, nullLng)
+        lngWinINet = InternetOpen(nullStr, INTERNET_OPEN_TYPE_PRECONFIG, nullStr, nullStr, nullLng)
         fcInternetOpen = Err().LastDllError
     End Function
 
@@ -568,7 +565,6 @@ MJH_Msgbox01:
                 System.Threading.Thread.Sleep(4000)
             End If
             Try
-                Dim filename = "test.txt"
                 myReq = Nothing
                 myReq = CType(System.Net.WebRequest.Create(uri), System.Net.FtpWebRequest)
                 myReq.Credentials = New System.Net.NetworkCredential(StrID, StrPass)
