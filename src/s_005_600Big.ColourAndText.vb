@@ -19,14 +19,12 @@ Partial Public Class s_005_600Big
     Private Sub ColorChenge_Kakutei()
         '選択されていたらカラーチェンジを加工確定する
         For j As Integer = 0 To ColorKako.Length - 1
-            ' Mode 1: only sizes with a pending colour change are written. All other sizes keep
-            ' their current file.
+            ' Only sizes with a pending colour change are written. All other sizes keep their
+            ' current file.
             If ColorKako(j).ColorKako = True Then
                 '**カラーチェンジ確定*************************************************************************
                 Dim ImgStream As FileStream = Nothing          ' FileStreamオブジェクト
                 Dim Img As Image = Nothing
-                ImgStream = Nothing
-                Img = Nothing
                 ' Once a size has been edited, the next edit starts from that size's saved file,
                 ' so edits build on each other. Otherwise the original photo is used.
                 If MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(j).KakoFlg = True Then
@@ -48,14 +46,13 @@ Partial Public Class s_005_600Big
                 ' 1.5 and 1500 px, this gives 2250 px.
                 Dim OutputHeight As Double = OutputWidth * MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjExif.objHiritsu
                 ' The bitmap is OutputHeight pixels wide and OutputWidth pixels tall, so
-                ' PrintSizeH becomes the bitmap height. Mode 1 performs the same sizing; modes 2
-                ' and 3 use TempInput as the size index.
+                ' PrintSizeH becomes the bitmap height. MojiIN and RakugakiIn size theirs the same
+                ' way for TempInput.
                 Dim Bmp As New Bitmap(CInt(OutputHeight), CInt(OutputWidth))
                 Dim g As Graphics = Graphics.FromImage(Bmp)
                 ' DrawImage stretches the source to exactly Bmp's width and height.
                 g.DrawImage(Img, 0, 0, Bmp.Width, Bmp.Height) ' 画像を縮小せずに描画する 
                 g.Dispose()
-                If g IsNot Nothing Then g.Dispose()
 
                 ' Only one colour filter is applied, in this priority: monochrome, then sepia,
                 ' then negative, then manual colour.
@@ -68,8 +65,8 @@ Partial Public Class s_005_600Big
                 ElseIf ColorKako(j).ManuColor = True Then               'マニュアルカラー
                     MJ_ImageFilters.ManuChenge(Bmp, ColorKako(j).R, ColorKako(j).G, ColorKako(j).B, ColorKako(j).BR, ColorKako(j).CT, ColorKako(j).SH)
                 End If
-                ' Mode 1 writes under the start-up folder in TempKako/Clr/<print name>/, with the
-                ' file name prefixed by C_.
+                ' The copy is written under the start-up folder in TempKako/Clr/<print name>/, with
+                ' the file name prefixed by C_.
                 Dim Path As String = Application.StartupPath
                 Dim Xpath As String = "/TempKako/Clr/" & Trim(MJ_Pram.ShopInfo.ShopPrintSize(j).PrintName) & "/C_" & MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjRead_No & MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjOnly_Filename
                 Img.Dispose()
@@ -189,9 +186,9 @@ Partial Public Class s_005_600Big
         If UdeB > 100 Then UdeB = 100 : HScrollBar3.Value = 100
         ' The labels show the value divided by 5, so 0 to 100 displays as 0 to 20. For example, 37
         ' shows as 7.4.
-        Label8.Text = "R : " & CStr(UdeR / 5).ToString
-        Label9.Text = "G : " & CStr(UdeG / 5).ToString
-        Label7.Text = "B : " & CStr(UdeB / 5).ToString
+        Label8.Text = "R : " & CStr(UdeR / 5)
+        Label9.Text = "G : " & CStr(UdeG / 5)
+        Label7.Text = "B : " & CStr(UdeB / 5)
         ' When all three channels are 0, only the labels change. Any earlier preview and its
         ' ColorKako settings are left as they were.
         If UdeR = 0 And UdeG = 0 And UdeB = 0 Then Exit Sub
@@ -342,8 +339,8 @@ Partial Public Class s_005_600Big
     Private Sub Button25_Click(sender As System.Object, e As System.EventArgs) Handles Button25.Click
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = True
-        Dim resutl As DialogResult = ColorDialog1.ShowDialog
-        If resutl = Windows.Forms.DialogResult.OK Then
+        Dim result As DialogResult = ColorDialog1.ShowDialog
+        If result = Windows.Forms.DialogResult.OK Then
             Button25.BackColor = ColorDialog1.Color
             FntCng()
         End If
@@ -463,7 +460,6 @@ Partial Public Class s_005_600Big
         Dim OutputHeight As Double = OutputWidth * MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjExif.objHiritsu
         Dim ImgStream As FileStream = Nothing          ' FileStreamオブジェクト
         Dim Img As Image = Nothing
-        Img = Nothing
         If MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).KakoFlg = True Then
             ImgStream = System.IO.File.OpenRead(MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).path)
         Else
@@ -556,7 +552,6 @@ Partial Public Class s_005_600Big
         Dim OutputHeight As Double = OutputWidth * MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjExif.objHiritsu
         Dim ImgStream As FileStream = Nothing          ' FileStreamオブジェクト
         Dim Img As Image = Nothing
-        Img = Nothing
         If MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).KakoFlg = True Then
             ImgStream = System.IO.File.OpenRead(MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).path)
         Else

@@ -165,8 +165,7 @@ Partial Public Class s_005_600Big
 
                                 End Try
                                 RakugakiLine(i).Lin_Bold = 0
-                                Dim medi As Color
-                                RakugakiLine(i).Lin_Color = medi
+                                RakugakiLine(i).Lin_Color = Nothing
                             Next
                             If Not RakugakiLine Is Nothing Then
                                 RakugakiLine = Nothing
@@ -264,29 +263,29 @@ Partial Public Class s_005_600Big
     End Sub
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         TimerCounter = TimerCounter + 1
-        Dim test As Integer
+        Dim Increment As Integer
         Select Case TimerCounter
             ' Acceleration while a button is held: ticks 1-6 do nothing (repeat delay), 7-14 step
             ' 1, 15-20 step 3, 21-27 step 7, then 11 per tick.
             Case Is < 7
                 Exit Sub
             Case Is < 15
-                test = 1
+                Increment = 1
             Case Is < 21
-                test = 3
+                Increment = 3
             Case Is < 28
-                test = 7
+                Increment = 7
             Case Else
-                test = 11
+                Increment = 11
         End Select
         If TimerUpDown = True Then
             ' Counting up changes both totals at once, since Button5_MouseUp does no reconciling.
-            MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order = MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order + test
-            MJ_Pram.ShopInfo.ShopPrintSize(TempInput).Order = MJ_Pram.ShopInfo.ShopPrintSize(TempInput).Order + test
+            MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order = MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order + Increment
+            MJ_Pram.ShopInfo.ShopPrintSize(TempInput).Order = MJ_Pram.ShopInfo.ShopPrintSize(TempInput).Order + Increment
         Else
             ' Only the per-image count drops here; the shop total is reconciled on mouse-up. The
             ' count is clamped at 0, while counting up has no upper limit.
-            MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order = MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order - test
+            MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order = MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order - Increment
             If MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order < 0 Then
                 MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).order = 0
             End If
@@ -461,9 +460,7 @@ Partial Public Class s_005_600Big
         Dim ReadName As String
 
         Dim g As Graphics
-        Dim ImgWidth2 As Double
 
-        Dim ImgWidth1 As Double
 
         Dim Hiritu As Double
         Dim Hiritu3 As Double
@@ -494,7 +491,7 @@ Partial Public Class s_005_600Big
 
         g = Nothing
         Dim NewSoruceIMG As Bitmap = Nothing
-        Dim SanImgName As String = ""
+        Dim StartupPath As String = ""
         Dim OldImgName As String = ""
 
         '既存画像確認（読み込み）
@@ -511,7 +508,6 @@ Partial Public Class s_005_600Big
                 If RetImg.Width < RetImg.Height Then
                     RetImg.RotateFlip(RotateFlipType.Rotate90FlipNone)
                 End If
-                ImgWidth1 = RetImg.Width / ImgWidth3
 
                 Dim CenterWid As Integer
                 Dim CenterHei As Integer
@@ -538,7 +534,7 @@ Partial Public Class s_005_600Big
                                     CType(ms, Single))
 
                 '画像保存先設定
-                SanImgName = Application.StartupPath
+                StartupPath = Application.StartupPath
                 OldImgName = "/TempKako/Trim/" & Trim(MJ_Pram.ShopInfo.ShopPrintSize(TempInput).PrintName) &
                             "/T_" & MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjRead_No &
                             MJ_Pram.SelImg(MJ_Pram.IntBicPath).Kihon.ObjOnly_Filename
@@ -561,10 +557,10 @@ Partial Public Class s_005_600Big
         ' The image is written to a temporary name first and then copied over the working file.
         MJ_Thumb.TH_hozon_ImageNonDespose(
                NewSoruceIMG,
-               SanImgName & ReadName)
+               StartupPath & ReadName)
 
         '============================================================
-        Dim GetUp As Boolean = False
+        Dim OK_FLG As Boolean = False
 
         ' Up to three copy attempts, 300 ms apart. Overwrite is on, so an earlier trim of the same
         ' size is replaced.
@@ -572,25 +568,25 @@ Partial Public Class s_005_600Big
             Try
                 '既存ファイルの取り込み
                 My.Computer.FileSystem.CopyFile(
-                    SanImgName & ReadName, _
-                    SanImgName & OldImgName,
+                    StartupPath & ReadName, _
+                    StartupPath & OldImgName,
                     True)
-                GetUp = True
+                OK_FLG = True
             Catch ex As Exception
                 Threading.Thread.Sleep(300)
             End Try
-            If GetUp = True Then
+            If OK_FLG = True Then
                 Exit For
             End If
         Next
-        If GetUp = False Then
+        If OK_FLG = False Then
             MsgBox("CPの不具合が発生しましたので、加工がうまくいかない可能性があります" & vbCrLf & _
                    "念のためもう一度拡大画面で確認してください")
         End If
 
         '============================================================
 
-        If GetUp = True Then My.Computer.FileSystem.DeleteFile(SanImgName & ReadName)
+        If OK_FLG = True Then My.Computer.FileSystem.DeleteFile(StartupPath & ReadName)
 
         ' The old thumbnail is disposed before being replaced.
         If Not MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).thumb Is Nothing Then
@@ -600,7 +596,7 @@ Partial Public Class s_005_600Big
 
         MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).thumb = MJ_Thumb.TH_FncThumb(NewSoruceIMG, 175, 118)
         '-------------------------------------------------
-        MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).path = SanImgName & If(GetUp, OldImgName, ReadName)
+        MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).path = StartupPath & If(OK_FLG, OldImgName, ReadName)
         MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).KakoFlg = True
         MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).H = NewSoruceIMG.Height
         MJ_Pram.SelImg(MJ_Pram.IntBicPath).Size(TempInput).W = NewSoruceIMG.Width
@@ -615,13 +611,13 @@ Partial Public Class s_005_600Big
         ' Untrimmed images are left as they are.
         If Not TrimAngle = 0 OrElse Not TrimUpDown = 0 OrElse Not TrimLR = 0 OrElse Not TrimScale = 1 Then
             Dim result As DialogResult
-            Dim kunovelEX As String
+            Dim Msg As String
             ' The dialog names the print size because the trim is saved for TempInput only. Cancel
             ' lets the user switch size first.
-            kunovelEX = "注文サイズ" & ChrW(&H3000) & ":" & ChrW(&H3000) & MJ_Pram.ShopInfo.ShopPrintSize(TempInput).PrintName & ChrW(&H3000) & _
+            Msg = "注文サイズ" & ChrW(&H3000) & ":" & ChrW(&H3000) & MJ_Pram.ShopInfo.ShopPrintSize(TempInput).PrintName & ChrW(&H3000) & _
                         "のトリミング作業を確定しますか？" & _
                         vbCrLf & vbCrLf & "注文サイズを変更する場合は、キャンセルボタンを押して注文サイズを変更して下さい"
-            result = MessageBox.Show(kunovelEX, _
+            result = MessageBox.Show(Msg, _
                 "確認",
                 MessageBoxButtons.OKCancel,
                 MessageBoxIcon.Question)
