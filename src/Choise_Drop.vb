@@ -50,9 +50,7 @@ Public Class Choise_Drop
 
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         Call oto(1)
-        Dim A As MsgBoxResult
-        A = Order_Stop()
-        If A = Windows.Forms.DialogResult.No Then
+        If Order_Stop() = Windows.Forms.DialogResult.No Then
             Exit Sub
         End If
 

@@ -30,9 +30,7 @@ Public Class Choise_Media
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Call oto(1)
 
-        Dim A As MsgBoxResult
-        A = Order_Stop()
-        If A = Windows.Forms.DialogResult.No Then
+        If Order_Stop() = Windows.Forms.DialogResult.No Then
             Exit Sub
         End If
 
@@ -42,25 +40,25 @@ Public Class Choise_Media
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim A As Boolean = False
-        Dim B As String
+        Dim Found As Boolean = False
+        Dim Drive As String
         Dim DRIVE_Name() As String = System.IO.Directory.GetLogicalDrives()
-        For Each B In DRIVE_Name
+        For Each Drive In DRIVE_Name
 
             ' A:, B: and C: are never checked; the first removable or CD drive whose root exists
             ' wins.
-            If B <> "A:\" Then
+            If Drive <> "A:\" Then
 
-                If B <> "B:\" Then
+                If Drive <> "B:\" Then
 
-                    If B <> "C:\" Then
-                        If GetDriveType(B) = DRIVETYPE.DRIVE_REMOVABLE OrElse _
-                                GetDriveType(B) = DRIVETYPE.DRIVE_CDROM Then
+                    If Drive <> "C:\" Then
+                        If GetDriveType(Drive) = DRIVETYPE.DRIVE_REMOVABLE OrElse _
+                                GetDriveType(Drive) = DRIVETYPE.DRIVE_CDROM Then
                             ' The root check is false for a drive with no media inserted, so empty
                             ' drives are passed over.
-                            If Directory.Exists(B) = True Then
-                                A = True
-                                ReadDrive = B
+                            If Directory.Exists(Drive) = True Then
+                                Found = True
+                                ReadDrive = Drive
                                 Exit For
                             End If
                         Else
@@ -73,7 +71,7 @@ Public Class Choise_Media
         Next
         ' With no media, an existing SelImg still opens the order screen; otherwise the message
         ' asks for media and the screen stays.
-        If A = False Then
+        If Found = False Then
 
             If SelImg IsNot Nothing Then
                 s_004_Order600.Show()
@@ -85,7 +83,7 @@ Public Class Choise_Media
             End If
         End If
 
-        If A = True Then
+        If Found = True Then
 
             s_003_Read.Show()
             Me.Close()

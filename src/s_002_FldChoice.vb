@@ -16,9 +16,7 @@ Public Class s_002_FldChoice
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Call oto(1)
-        Dim A As MsgBoxResult
-        A = Order_Stop()
-        If A = Windows.Forms.DialogResult.No Then
+        If Order_Stop() = Windows.Forms.DialogResult.No Then
             Exit Sub
         End If
 
