@@ -93,7 +93,7 @@ Public Class s_007_UpLoad
         My.Computer.FileSystem.CreateDirectory(SizePath & MISC)
 
         ' The image must be saved before AddImg is disposed below.
-        TH_hozon_ImageNonDespose(CType(OkuriSaki.AddImg, Bitmap), SizePath & "/DCIM/Adress.jpg")
+        TH_hozon_ImageNonDespose(CType(OkuriSaki.AddImg, Bitmap), SizePath & DCIM & "/Adress.jpg")
 
         Dim txt As String = (strHDR & _
                             "[JOB]" & vbNewLine & _
@@ -103,7 +103,7 @@ Public Class s_007_UpLoad
                             "IMG FMT = EXIF2 -J" & vbNewLine & _
                             "<IMG SRC = ""../DCIM/Adress.jpg"">" & vbNewLine)
 
-        My.Computer.FileSystem.WriteAllText(SizePath & "/MISC/AUTPRINT.MRK", txt, False, System.Text.Encoding.Default)
+        My.Computer.FileSystem.WriteAllText(SizePath & MISC & "/AUTPRINT.MRK", txt, False, System.Text.Encoding.Default)
 
         If OkuriSaki.AddImg IsNot Nothing Then
             OkuriSaki.AddImg.Dispose()
@@ -376,9 +376,9 @@ Public Class s_007_UpLoad
             ' Unedited images whose short side is at most px are copied as they are, never scaled
             ' up. Edited images are always rescaled to px, which can enlarge them. For example, a
             ' short side of 4000 with px 880 gives a scale of 0.22.
-            If ImgHeigth > CType(px, Integer) OrElse SelImg(i).Size(val).KakoFlg = True Then  'pxより大きいか加工されている時は拡大縮小
+            If ImgHeigth > px OrElse SelImg(i).Size(val).KakoFlg = True Then  'pxより大きいか加工されている時は拡大縮小
                 TH_ExifFileClear()
-                ImgScale = CType(px, Double) / CType(ImgHeigth, Double)   '拡大率
+                ImgScale = px / ImgHeigth   '拡大率
                 newimg = DoResize(i, val, ImgScale)
                 If SelImg(i).Size(val).KakoFlg = True Then
                     ' When TH_ExifFile returns False, the image is saved with TH_hozon instead.
@@ -435,7 +435,7 @@ Public Class s_007_UpLoad
 
         ' The MRK file is written only after every image is done. An abort returns at the top of
         ' the loop before this point, so no job file is written for that size.
-        stream = New StreamWriter(SizePath & "/MISC/AUTPRINT.MRK", False, System.Text.Encoding.Default)
+        stream = New StreamWriter(SizePath & MISC & "/AUTPRINT.MRK", False, System.Text.Encoding.Default)
 
         stream.Write(strtyumon.ToString)
 
@@ -449,10 +449,9 @@ Public Class s_007_UpLoad
         Dim ENCODER As System.Drawing.Imaging.Encoder = Imaging.Encoder.Quality
         Dim PRAMLIST As System.Drawing.Imaging.EncoderParameters
         Dim PARAM As System.Drawing.Imaging.EncoderParameter
-        Dim QUALITY As Long = 95
 
         PRAMLIST = New System.Drawing.Imaging.EncoderParameters(1)
-        PARAM = New System.Drawing.Imaging.EncoderParameter(ENCODER, QUALITY)
+        PARAM = New System.Drawing.Imaging.EncoderParameter(ENCODER, QR)
         PRAMLIST.Param(0) = PARAM
 
 
@@ -712,7 +711,7 @@ Public Class s_007_UpLoad
             ' Passive enabled な場合　（受身的な行為）　FTPサーバー側に任せる
 
             ' ftpコマンド実行
-            Using studio As Stream = requestserver.GetRequestStream
+            Using ftpStream As Stream = requestserver.GetRequestStream
 
                 Dim datalen As Long = My.Computer.FileSystem.GetFileInfo(LocalPath).Length
                 '送信するデータのサイズを取得
@@ -742,10 +741,10 @@ Public Class s_007_UpLoad
                     End If
                     '合計させる
                     TtlWriThred = TtlWriThred + readLength
-                    studio.Write(buffer, 0, readLength)
+                    ftpStream.Write(buffer, 0, readLength)
                     ' The division runs only after at least one byte is read, so an empty file
                     ' never divides by zero. For example, 51250 of 102500 bytes gives 50.
-                    TtlWriSize = CType(TtlWriThred / datalen, Double) * 100
+                    TtlWriSize = TtlWriThred / datalen * 100
 
                     Try
 
@@ -769,7 +768,7 @@ Public Class s_007_UpLoad
 
                 ProgressBar2.Value = 101
 
-                studio.Close()
+                ftpStream.Close()
 
                 ' GetResponse finishes the FTP transfer, so the success flag is set only after it
                 ' returns.

@@ -545,7 +545,7 @@ Public Class s_031_backLoad
         ' Dividing by 25.4 converts millimetres to inches. The 0.1 and 10 steps round to the
         ' nearest 10. For 89 at 250: 875.98 becomes 88, so maxpx is 880.
         maxpx = CInt(((sizeH / 25.4) * KAIZODO) * 0.1)
-        maxpx = Fix(maxpx) * 10
+        maxpx = maxpx * 10
         imgfld = ""
         j = 1
         Dim i As Integer
@@ -681,7 +681,7 @@ Public Class s_031_backLoad
             End If
         Next i
         'DPOF用ファイルを書き出す
-        Dim sw As New System.IO.StreamWriter(SizePath & "/MISC/AUTPRINT.MRK", False, System.Text.Encoding.Default)
+        Dim sw As New System.IO.StreamWriter(SizePath & MISC & "/AUTPRINT.MRK", False, System.Text.Encoding.Default)
         ' AUTPRINT.MRK is overwritten and written in the system's default ANSI code page.
         sw.Write(sb.ToString())
         sw.Close()
@@ -700,10 +700,9 @@ Public Class s_031_backLoad
         Dim encoderParam As System.Drawing.Imaging.EncoderParameter
         myEncoder = System.Drawing.Imaging.Encoder.Quality
 
-        Dim kaizodo As Long = 95
         Dim myEncoderParameters As New System.Drawing.Imaging.EncoderParameters(1)
 
-        encoderParam = New System.Drawing.Imaging.EncoderParameter(myEncoder, kaizodo)
+        encoderParam = New System.Drawing.Imaging.EncoderParameter(myEncoder, MJ_Pram.QR)
         myEncoderParameters.Param(0) = encoderParam
         Dim bs As System.IO.MemoryStream = Nothing
         NewImg.Save(bs, jgpEncoder, myEncoderParameters)
@@ -769,7 +768,7 @@ Public Class s_031_backLoad
         End If
         BaseImg.Dispose()
         BaseImg = Nothing
-        Return CType(KizonImg, Bitmap)
+        Return KizonImg
 
     End Function
     ''' <summary>
