@@ -154,7 +154,7 @@ Module MJ_ExifReader
     '   Exif固有（InteroperabilityIFDPointer）
     Private Const ET_InteroperabilityIFDPointer As Integer = &HA005 '   InteroperabilityIFDPointer  40965
     '   Thumbnail ([thumbnail index])
-    Private Const ET_ThumbData As Integer = &H501B                  '   ThumbData               20507
+    Friend Const ET_ThumbData As Integer = &H501B                  '   ThumbData               20507
     '                           ===================================================================
     '   JPEGタグ
     Private Const ET_SOI As Integer = &HFFD8                                    ' Start of image
@@ -240,7 +240,6 @@ Module MJ_ExifReader
 
         Dim stream As System.IO.Stream = Nothing
         Dim br As System.IO.BinaryReader = Nothing
-        stream = Nothing
         stream = System.IO.File.Open(OldImg, System.IO.FileMode.Open, System.IO.FileAccess.Read)
         '   --- ExifDataのチェック --------------------------------
 
@@ -324,7 +323,6 @@ Module MJ_ExifReader
         '   7.　Ｉフダクター作成
         Ifc = MJ_Thumb.FncGetEncoderInfo("image/jpeg")
         Dim Eco As Encoder = Encoder.Quality                            '   画質設定
-        Dim QR As Long = MJ_Pram.QR
         Dim ea As EncoderParameters
         Dim ep As EncoderParameter
         If ThumbImg IsNot Nothing Then
@@ -848,7 +846,6 @@ Module MJ_ExifReader
                 ExifRead.ObjExif.ExifDate = ""
                 ExifRead.ObjExif.ExifFNomber = ""
                 ExifRead.ObjExif.ExifIso = ""
-                ExifRead.ObjExif.ExifIso = ""
                 ExifRead.ObjExif.ExifSSpeed = ""
                 ExifRead.ObjExif.ExifLens = ""
                 ExifRead.ObjExif.ExifEV = ""
@@ -865,7 +862,6 @@ Module MJ_ExifReader
             ExifRead.ObjExif.ExifCompany = ""
             ExifRead.ObjExif.ExifDate = ""
             ExifRead.ObjExif.ExifFNomber = ""
-            ExifRead.ObjExif.ExifIso = ""
             ExifRead.ObjExif.ExifIso = ""
             ExifRead.ObjExif.ExifSSpeed = ""
             ExifRead.ObjExif.ExifLens = ""
@@ -892,7 +888,6 @@ Module MJ_ExifReader
         Dim resizeRatio As Double                       '起こしファイルのアスペクト比
         Dim aspectRatio As Double
         Dim SyukuX As Integer
-        Dim SyukuY As Integer
 
         Dim thumbImg As Image = Nothing
         If orig.Height > orig.Width Then

@@ -22,9 +22,9 @@ Module MJ_Photo
         Using fs As System.IO.FileStream = System.IO.File.OpenRead(FLName)
             Dim original As Image = Image.FromStream(fs, False, False)
             Dim l As Integer() = original.PropertyIdList                        '利用可能なプロパティor項目ID
-            ' 20507 is the GDI+ property tag for embedded EXIF thumbnail data; IndexOf gives -1
-            ' when the file has none.
-            iTh = Array.IndexOf(l, 20507)                                    'thumbが無い
+            ' ET_ThumbData is the GDI+ property tag for embedded EXIF thumbnail data; IndexOf gives
+            ' -1 when the file has none.
+            iTh = Array.IndexOf(l, MJ_ExifReader.ET_ThumbData)                                    'thumbが無い
             If iTh = -1 Then
                 Dim thumb As System.Drawing.Image
                 Dim nw As Integer
@@ -124,7 +124,7 @@ Module MJ_Photo
         'エッジのピクセルは書き込まない
 
         '2004/02/02はじめてのエッジ対応
-        With CType(SourceImage, Bitmap)
+        With Source
             '初期設定
             BMPDate = .LockBits(New Rectangle(0, 0, .Width, .Height), Imaging.ImageLockMode.ReadWrite, PixelFormat.Format24bppRgb)
             DTLen = BMPDate.Stride
