@@ -479,7 +479,7 @@ Partial Public Class s_005_600Big
                 ' scales and moves with the trim. MojiX/MojiY are offsets from the image centre.
                 If Trim(Me.Moji) <> "" Then
 
-                    Dim Font As String = CStr(Me.ComboBox1.SelectedItem)
+                    Dim MjFont As String = CStr(Me.ComboBox1.SelectedItem)
 
                     Dim myFont As Font = Nothing
                     ' Some fonts do not offer every style. The style falls back to Regular and
@@ -487,14 +487,14 @@ Partial Public Class s_005_600Big
                     ' attempt also throws, the outer Catch skips the rest of this block, including
                     ' the drawing overlay.
                     Try
-                        myFont = New Font(Font, Me.MojiSize, Me.FS, GraphicsUnit.Pixel)
+                        myFont = New Font(MjFont, Me.MojiSize, Me.FS, GraphicsUnit.Pixel)
                     Catch ex As Exception
                         Me.FS = FontStyle.Regular
                         Try
-                            myFont = New Font(Font, Me.MojiSize, Me.FS, GraphicsUnit.Pixel)
+                            myFont = New Font(MjFont, Me.MojiSize, Me.FS, GraphicsUnit.Pixel)
                         Catch ex2 As Exception
                             Me.FS = FontStyle.Bold
-                            myFont = New Font(Font, Me.MojiSize, Me.FS, GraphicsUnit.Pixel)
+                            myFont = New Font(MjFont, Me.MojiSize, Me.FS, GraphicsUnit.Pixel)
                         End Try
                     End Try
 
