@@ -464,9 +464,9 @@ Partial Public Class s_005_600Big
 
                 ' Kernel sums can fall far outside 0..255. For example, a centre of 200 with dark
                 ' neighbours gives 9 * 200 = 1800, which is clamped to 255.
-                r = RGBRange(CInt(((r + RUpper) \ Weight)))
-                g = RGBRange(CInt(((g + GUpper) \ Weight)))
-                b = RGBRange(CInt(((b + BUpper) \ Weight)))
+                r = RGBRange((r + RUpper) \ Weight)
+                g = RGBRange((g + GUpper) \ Weight)
+                b = RGBRange((b + BUpper) \ Weight)
                 NewBMP.SetPixel(i, j, Color.FromArgb(r, g, b))
             Next
         Next

@@ -314,9 +314,9 @@ Partial Public Class s_005_600Big
                             Me.HScrollBar1.Value = 0
                             Me.HScrollBar2.Value = 0
                             Me.HScrollBar3.Value = 0
-                            Me.Label8.Text = "R : " & CStr(0)
-                            Me.Label9.Text = "G : " & CStr(0)
-                            Me.Label7.Text = "B : " & CStr(0)
+                            Me.Label8.Text = "R : 0"
+                            Me.Label9.Text = "G : 0"
+                            Me.Label7.Text = "B : 0"
                             ResumeLayout()
 
                             ' Only sizes flagged as colour-adjusted are cleared.

@@ -573,10 +573,10 @@ Public Class s_031_backLoad
                 '縮小が必要か判断
                 Dim max_x As Integer
                 If MJ_Pram.SelImg(i).Size(val).KakoFlg = True Then
-                    max_x = CInt(Math.Min(MJ_Pram.SelImg(i).Size(val).H, MJ_Pram.SelImg(i).Size(val).W))
+                    max_x = Math.Min(MJ_Pram.SelImg(i).Size(val).H, MJ_Pram.SelImg(i).Size(val).W)
 
                 Else
-                    max_x = CInt(Math.Min(MJ_Pram.SelImg(i).Kihon.ObjExif.ObjHigth, MJ_Pram.SelImg(i).Kihon.ObjExif.ObjWidth))
+                    max_x = Math.Min(MJ_Pram.SelImg(i).Kihon.ObjExif.ObjHigth, MJ_Pram.SelImg(i).Kihon.ObjExif.ObjWidth)
 
                 End If
                 ' Processed images (KakoFlg) are always re-encoded. When their short side is under
