@@ -19,7 +19,6 @@ Public Class s_007_UpLoad
 
     Private OrderList As System.Text.StringBuilder
     Private strHDR As String
-    Private strtyumon As String
 
 
 #Region "初期化処理"

@@ -25,8 +25,6 @@ Public Class s_031_backLoad
     Dim GoFlg As Boolean
     Dim OrderList As StringBuilder
     Dim strHDR As String
-    Dim strtyumon As String
-    Dim DirName As String
 
 
     ''' <summary>
